@@ -1,0 +1,780 @@
+Imports System.Drawing.Drawing2D
+Imports System.Drawing.Imaging
+Imports System.Globalization
+Imports System.Runtime.InteropServices
+Imports Ionic.Utils.Zip
+
+Partial Public Class frmMain
+  Inherits System.Windows.Forms.Form
+
+#Region "Declarations"
+  <DllImport("Msimg32.dll", EntryPoint:="AlphaBlend", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> Private Shared Function AlphaBlend(ByRef hdcDest As IntPtr, ByVal nXDest As Integer, ByVal nYDest As Integer, ByVal nWidth As Integer, ByVal nHeight As Integer, ByRef hdcSrc As IntPtr, ByVal nXSrc As Integer, ByVal nYSrc As Integer, ByVal nWidthSrc As Integer, ByVal nHeightSrc As Integer, ByRef blend As BlendFunction) As Boolean
+  End Function
+
+  <DllImport("kernel32.dll", EntryPoint:="RtlMoveMemory", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> Private Shared Sub RtlMoveMemory(ByVal Destination As Int32, ByVal Source As BlendFunction, ByVal Length As Int64)
+  End Sub
+
+  Private ImageCollection As Collection
+#End Region
+
+#Region "File Menu Events"
+  Private Sub RemoveSelectedRows(ByVal index As Short)
+    Dim TempSel(-1) As Boolean
+    Dim FirstSelRowIndex As Int32 = 0
+    FirstSelRowIndex = -1
+
+    Try
+      ' Selection is copied into TempSel before any removal, because removing rows changes both
+      ' the indices and the selection.
+      ReDim TempSel(DataGridView.RowCount - 1)
+      For i As Int32 = 0 To DataGridView.RowCount - 1
+        If DataGridView.Rows(i).Cells(1).Selected Then
+          TempSel(i) = True
+          If FirstSelRowIndex < 0 Then
+            FirstSelRowIndex = i
+          End If
+        Else
+          TempSel(i) = False
+        End If
+      Next
+
+      ' Rows are removed from the last index down, so RemoveAt never shifts a row whose index the
+      ' loop has yet to visit.
+      For i As Int32 = DataGridView.RowCount - 1 To 0 Step -1
+
+        If TempSel(i) Then
+          ' The cache entry is removed under the file name held in the row, the same key
+          ' OnRefreshDates and ExportZipArchive use to add readers.
+          ImageCollection.Remove(DataGridView.Rows(i).Cells(ResourceStrings.GetString(1106048911)).Value)
+          DataGridView.Rows.RemoveAt(i)
+        End If
+
+      Next
+
+      ' FirstSelRowIndex stays -1 when no cell in column 1 was selected.
+      SelectRow(FirstSelRowIndex)
+
+      If DataGridView.RowCount = 0 Then
+        ExportMenuItem.Enabled = False
+      End If
+
+    Catch ex As Exception
+      RegistryHelper.ShowError(Me.Name, ex)
+    End Try
+  End Sub
+
+  Private Sub OnSortClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    RemoveSelectedRows(CShort(_currentIndex))
+  End Sub
+
+#End Region
+
+  Private Sub OnFadeTimerTick(ByVal sender As Object, ByVal e As EventArgs)
+    Dim matrix As ColorMatrix
+    Dim attributes As New ImageAttributes
+    Dim sourceRect As Rectangle
+    Dim frame As Bitmap
+    Dim g As Graphics
+
+    sourceRect = Rectangle.Round(_originalImage.GetBounds(GraphicsUnit.Pixel))
+
+    Try
+      ' Each tick starts from a fresh copy of _displayImage, so the alpha is absolute rather than
+      ' stacking over earlier ticks.
+      frame = New Bitmap(_displayImage)
+      g = Graphics.FromImage(frame)
+
+      _fadeLevel += _fadeStep
+      ' Float steps can overshoot 1, so the level is clamped. From 0.5 in steps of 0.05, it takes
+      ' about ten ticks to reach 1.
+      If _fadeLevel > 1.0 Then
+        _fadeLevel = 1
+      End If
+
+      ' The fourth row zeroes the source alpha and the fifth adds _fadeLevel, so every pixel is
+      ' drawn with alpha equal to _fadeLevel.
+      matrix = New ColorMatrix(New Single()() {
+        New Single() {1, 0, 0, 0, 0},
+        New Single() {0, 1, 0, 0, 0},
+        New Single() {0, 0, 1, 0, 0},
+        New Single() {0, 0, 0, 0, 0},
+        New Single() {0, 0, 0, _fadeLevel, 1}})
+
+      attributes.SetColorMatrix(matrix)
+      g.DrawImage(_originalImage, sourceRect, 0, 0, _originalImage.Width, _originalImage.Height, GraphicsUnit.Pixel, attributes)
+
+      PreviewPictureBox.Image = frame
+
+      ' The level and step are reset for the next fade before the timer stops.
+      If _fadeLevel >= 1 Then
+        _fadeLevel = 0.5F
+        _fadeStep = 0.05F
+        FadeTimer.Enabled = False
+      End If
+
+      g.Dispose()
+
+    Catch ex As Exception
+      RegistryHelper.ShowError(Me.Name, ex)
+    End Try
+  End Sub
+
+  Private Sub OnOptionsClick(ByVal sender As Object, ByVal e As EventArgs)
+    Dim options As New frmOptions
+
+    Try
+      ' Values go back to the fields only when the dialog was not cancelled.
+      options.FrameRate = _frameRate
+      options.SlideShowRunning = _isSlideShowRunning
+      options.Ready = _isReady
+
+      options.ShowDialog(Me)
+
+      If Not options.Cancelled Then
+        _frameRate = options.FrameRate
+        _isSlideShowRunning = options.SlideShowRunning
+        _isReady = options.Ready
+      End If
+
+      options.Close()
+      options.Dispose()
+      options = Nothing
+
+    Catch ex As Exception
+      RegistryHelper.ShowError(Me.Name, ex)
+    End Try
+  End Sub
+
+#Region "Help Menu Events"
+
+  Private Sub OnHelpClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Try
+      Help.ShowHelp(Me, HelpProvider.HelpNamespace, HelpNavigator.Topic, "General.htm")
+
+    Catch ex As Exception
+      RegistryHelper.ShowError(Me.Name, ex)
+    End Try
+  End Sub
+
+  Private Sub RefreshMenuChecks(ByVal sender As Object, ByVal e As MouseEventArgs)
+    ' The -1 default makes a missing setting show as checked.
+    SettingMenuItem.Checked = RegistryHelper.ReadIntSetting(ResourceStrings.GetString(1106045077), -1) <> 0
+
+    Dim status As Integer = RegistryHelper.ReadIntSetting(ResourceStrings.GetString(1106044191), 47)
+    ' This only ever disables the item. Nothing here enables it again.
+    If status = 205 Or status = 202 Then
+      LicenseMenuItem.Enabled = False
+    End If
+  End Sub
+
+  Private Sub OnNoOpClick(ByVal sender As Object, ByVal e As EventArgs)
+  End Sub
+
+  Private Sub OnAboutClick(ByVal sender As Object, ByVal e As EventArgs)
+    Try
+      Dim helpView As New frmHelp
+      helpView.ShowDialog(Me)
+      helpView.Close()
+      helpView.Dispose()
+    Catch ex As Exception
+      RegistryHelper.ShowError(Me.Name, ex)
+    End Try
+
+  End Sub
+
+  Private Sub OnShowPreviewClick(ByVal sender As Object, ByVal e As EventArgs)
+    Try
+      If Not My.Forms.frmPreview.Visible Then
+        My.Forms.frmPreview.Show(Me)
+      End If
+    Catch ex As Exception
+      RegistryHelper.ShowError(Me.Name, ex)
+    End Try
+  End Sub
+
+#End Region
+
+#Region "Form Events"
+
+  Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs)
+    ' Static locals keep their value across calls, so the expiry warning appears at most once per
+    ' process.
+    Static _isDirty As Boolean = False
+    Static _expiryWarningShown As Boolean = False
+
+    Dim status As Short
+    Dim installDate As DateTime
+    Dim expiryDate As DateTime
+    Dim daysLeft As Integer
+    Dim stamp As String
+
+    Try
+      ' 47 is the value used when the setting is absent. The empty-stamp branch below writes the
+      ' same value.
+      status = CShort(RegistryHelper.ReadIntSetting(ResourceStrings.GetString(1106044191), 47))
+      LicenseStatusLabel.Text = CStr(status)
+
+      Select Case status
+        Case 302, 205
+          If LicenseCheck.HasLicense(ResourceStrings.GetString(1106035249)) Then
+            ActivateMenuItem.Enabled = False
+          End If
+
+        Case 202
+          If LicenseCheck.HasLicense(ResourceStrings.GetString(1106035244)) Then
+            ActivateMenuItem.Enabled = False
+          End If
+
+          stamp = RegistryHelper.ReadStringSetting(ResourceStrings.GetString(1106044218), String.Empty)
+
+          If stamp <> String.Empty Then
+            Try
+              ' The stamp holds two 16-hex-digit Int64 values for DateTime.FromBinary. A stamp
+              ' shorter than 32 characters throws here and takes the Catch path below.
+              installDate = DateTime.FromBinary(Convert.ToInt64(stamp.Substring(0, 16), 16))
+              expiryDate = DateTime.FromBinary(Convert.ToInt64(stamp.Substring(16, 16), 16))
+
+              ' Days truncates, so 12 hours left gives 0 and falls into the expired branch. 6 days
+              ' 23 hours gives 6 and shows the warning.
+              daysLeft = expiryDate.Subtract(Now).Days
+
+              Select Case daysLeft
+                Case Is <= 0
+                  ActivateMenuItem.Enabled = False
+                  RegistryHelper.WriteIntSetting(ResourceStrings.GetString(1106044191), 302)
+                  MessageBox.Show(ResourceStrings.GetString(1106035655), ResourceStrings.GetString(1106035571), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                  Close()
+                Case Is <= 7
+                  If Not _expiryWarningShown Then
+                    ActivateMenuItem.Enabled = False
+                    MessageBox.Show(ResourceStrings.GetString(1106035485) & daysLeft & ResourceStrings.GetString(1106035964), ResourceStrings.GetString(1106035863), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                    _expiryWarningShown = True
+                  End If
+              End Select
+
+              ActivateMenuItem.Enabled = True
+
+            Catch ex As Exception
+              ActivateMenuItem.Enabled = False
+              RegistryHelper.WriteIntSetting(ResourceStrings.GetString(1106044191), 302)
+              MessageBox.Show(ResourceStrings.GetString(1106035902), ResourceStrings.GetString(1106035571), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+              Close()
+            End Try
+          Else
+            RegistryHelper.WriteIntSetting(ResourceStrings.GetString(1106044191), 47)
+          End If
+
+        Case 203
+          ActivateMenuItem.Enabled = True
+          OpenFolderMenuItem.Enabled = False
+          OpenTrackMenuItem.Enabled = False
+          ExportMenuItem.Enabled = False
+          MessageBox.Show(ResourceStrings.GetString(1106035655), ResourceStrings.GetString(1106035571), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+          Close()
+
+        Case Else
+          If LicenseCheck.IsLicensed() Then
+            RegistryHelper.WriteIntSetting(ResourceStrings.GetString(1106044191), 302)
+          End If
+          ActivateMenuItem.Enabled = False
+      End Select
+
+    Catch ex As Exception
+      RegistryHelper.ShowError(Me.Name, ex)
+    End Try
+  End Sub
+
+  Private Sub HandleFileDrop(ByVal sender As Object, ByVal e As DragEventArgs) Handles Me.DragDrop
+    Try
+      If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+
+        Dim s() As String = DirectCast(e.Data.GetData(DataFormats.FileDrop), String())
+
+
+        Me.LoadDirectories(s)
+
+
+      End If
+    Catch ex As Exception
+      RegistryHelper.ShowError(Me.Name, ex)
+    End Try
+  End Sub
+
+  Private Sub OnDragEnterFile(ByVal sender As Object, ByVal e As DragEventArgs) Handles Me.DragEnter
+    Try
+      ' Only file drops get a Copy effect. Any other data is refused before it reaches
+      ' HandleFileDrop.
+      If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+        e.Effect = DragDropEffects.Copy
+      Else
+        e.Effect = DragDropEffects.None
+      End If
+
+    Catch ex As Exception
+      RegistryHelper.ShowError(Me.Name, ex)
+    End Try
+  End Sub
+
+#End Region
+
+
+  Private Sub OnActivationClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Dim Act As frmActivation
+    Dim ret As DialogResult
+
+    Act = New frmActivation
+
+    ret = Act.ShowDialog(Me)
+
+    If ret = Windows.Forms.DialogResult.OK Then
+
+    End If
+
+  End Sub
+
+  Friend Sub SetStatusText(ByVal theText As String)
+  End Sub
+
+#Region "Image Menu"
+
+  Private Sub OnRefreshDates(ByVal sender As Object, ByVal e As System.EventArgs)
+
+    Dim GPSEle As Single
+    Dim GPSLat As Double
+    Dim GPSLon As Double
+    Dim Waypoint As MainWindow
+    Dim attrval As String
+
+    Dim myFormatDateTime As CultureInfo = New CultureInfo("de-DE")
+
+    Dim filename As String
+    Dim Idx As Int32
+    Dim candidate As ExifReader
+
+    Dim FoundIdx As Int32
+    Dim foundmatch As Boolean
+    Dim DateTimeTaken As DateTime
+    Dim SegmentIdx As Int32
+    Dim diffsecs As Int32
+
+    Dim SplitDateTimeText() As String
+    Dim SplitTimeText() As String
+
+    Try
+
+      Me.Cursor = Cursors.WaitCursor
+
+      ProgressBar.Visible = True
+      ProgressBar.Value = 0
+      ProgressBar.Maximum = DataGridView.Rows.Count
+
+      ProgressTextLabel.Text = ResourceStrings.GetString(1106035754)
+      ProgressTextLabel.Visible = True
+      ProgressTextLabel.Refresh()
+
+      For Idx = 0 To DataGridView.Rows.Count - 1
+
+        ' The best distance so far is reset for each photo, so a match never carries over to the
+        ' next row.
+        Dim threshdiffsecs As Long = Long.MaxValue
+
+        filename = CStr(DataGridView.Rows(Idx).Cells(ResourceStrings.GetString(1106048911)).Value)
+
+        ' Readers are cached in ImageCollection by file name, so the tool runs at most once per
+        ' file while it stays cached.
+        If Not ImageCollection.Contains(filename) Then
+
+          candidate = New ExifReader
+
+          candidate.RunExifTool(filename, Me)
+          ImageCollection.Add(candidate, filename)
+
+        Else
+          candidate = CType(ImageCollection.Item(filename), ExifReader)
+        End If
+
+
+        ' Tag 2 is split as "Y/M/D h:m:s". A value without a space makes index 1 out of range, and
+        ' the outer Catch then ends the whole loop.
+        attrval = candidate._tags(2).Value.ToString
+
+        SplitDateTimeText = (attrval).Split(" "c)
+
+        SplitTimeText = SplitDateTimeText(1).Split(":"c)
+
+        SplitDateTimeText = SplitDateTimeText(0).Split("/"c)
+
+        ' The year must lie strictly between 1990 and 3000. Otherwise the loop exits, and rows
+        ' after this one are left unmatched.
+        If CDbl(SplitDateTimeText(0)) > 1990 And CDbl(SplitDateTimeText(0)) < 3000 Then
+          ' The parts are reordered to "D/M/Y h:m:s". CDate parses with the current culture, so
+          ' the result follows its day and month order.
+          DateTimeTaken = CDate(String.Format("{0}/{1}/{2} {3}:{4}:{5}", SplitDateTimeText(2), SplitDateTimeText(1), SplitDateTimeText(0), SplitTimeText(0), SplitTimeText(1), SplitTimeText(2)))
+        Else
+          MessageBox.Show("Unable to Read Candidate Date/Time. Please Check Camera Time", "Image Date/Time Problem.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+          Exit For
+        End If
+
+        ' The offset is subtracted from the camera time. With an offset of 3600, a photo stamped
+        ' 14:00:00 is matched against track time 13:00:00.
+        DateTimeTaken = DateTimeTaken.AddSeconds(-_timeOffsetSeconds)
+
+
+        ' LightBlue cells keep their colour. Other cells are reset to White, and only matched rows
+        ' turn Pink.
+        If DataGridView.Rows(Idx).Cells(ResourceStrings.GetString(1106048928)).Style.BackColor <> Color.LightBlue Then
+          DataGridView.Rows(Idx).Cells(ResourceStrings.GetString(1106048928)).Style.BackColor = Color.White
+        End If
+
+        Dim datediff As TimeSpan
+
+        ' This Do runs only once. It exists so that Exit Do can leave both the entry loop and the
+        ' point loop in one step.
+        Do
+          For Each Waypoint In TrackData.Entries
+
+            foundmatch = False
+            diffsecs = Int32.MaxValue
+            FoundIdx = Int32.MaxValue
+
+            For SegmentIdx = 0 To Waypoint.Offset - 1
+
+              datediff = Waypoint.Thumbnails(SegmentIdx).TimeStamp - DateTimeTaken
+
+              ' CInt rounds half to even, so 60.5 s counts as 60 and 61.5 s as 62.
+              diffsecs = CInt(datediff.TotalSeconds)
+
+              ' The match window is -_matchToleranceSeconds to +_matchToleranceSeconds. Points
+              ' earlier than the window do nothing. The first point later than it ends the search
+              ' for this photo, so points are taken to be in ascending time order. With a
+              ' tolerance of 60, a point 61 s after the photo stops the search.
+              Select Case diffsecs
+                Case Is >= -_matchToleranceSeconds
+
+                  If diffsecs <= _matchToleranceSeconds Then
+
+                    ' A strict less-than means that on a tie the earlier point is kept.
+                    If Math.Abs(diffsecs) < Math.Abs(threshdiffsecs) Then
+
+                      threshdiffsecs = diffsecs
+                      GPSLat = Waypoint.Thumbnails(SegmentIdx).Latitude
+                      GPSLon = Waypoint.Thumbnails(SegmentIdx).Longitude
+                      GPSEle = Waypoint.Thumbnails(SegmentIdx).Elevation
+                      foundmatch = True
+                      FoundIdx = diffsecs
+
+                    End If
+
+                  Else
+                    Exit Do
+                  End If
+
+              End Select
+
+            Next
+          Next
+          Exit Do
+        Loop
+
+        If foundmatch Then
+          DataGridView.Rows(Idx).Cells(ResourceStrings.GetString(1106048928)).Style.BackColor = Color.Pink
+
+          candidate._tags(7).Value = CoordinateConverter.FormatDegreesDms(GPSLat, False)
+          ' A latitude of exactly 0 gets the same reference as a positive one. The same holds for
+          ' longitude below.
+          If GPSLat >= 0 Then
+            candidate._tags(6).Value = ResourceStrings.GetString(1106050508)
+          Else
+            candidate._tags(6).Value = ResourceStrings.GetString(1106050548)
+          End If
+
+          candidate._tags(9).Value = CoordinateConverter.FormatDegreesDms(GPSLon, True)
+
+          If GPSLon >= 0 Then
+            candidate._tags(8).Value = ResourceStrings.GetString(1106050556)
+          Else
+            candidate._tags(8).Value = ResourceStrings.GetString(1106050532)
+          End If
+
+          candidate._tags(10).Value = Format(GPSEle, ResourceStrings.GetString(1106036036))
+
+          candidate._isDirty = True
+          candidate._useLegacyArgs = False
+
+          SaveMenuItem.Enabled = True
+          SaveButton.Enabled = True
+
+        End If
+
+        ProgressBar.Value += 1
+        ProgressBar.Refresh()
+
+
+      Next
+
+    Catch ex As Exception
+      RegistryHelper.ShowError(Me.Name, ex)
+    End Try
+
+
+    ProgressBar.Visible = False
+    ProgressTextLabel.Visible = False
+
+    Me.Cursor = Cursors.Default
+
+  End Sub
+
+  Private Sub OnOffsetClick(ByVal sender As Object, ByVal e As System.EventArgs)
+
+    Dim ReconView As TimerSettingsForm
+
+    ReconView = New TimerSettingsForm(AppState.IsTrialExpired)
+
+    Try
+
+      ' ResultCode carries the offset in seconds in both directions. Only OK applies it.
+      ReconView.ResultCode = _timeOffsetSeconds
+
+      If ReconView.ShowDialog(Me) = DialogResult.OK Then
+        _timeOffsetSeconds = ReconView.ResultCode
+      End If
+
+    Catch ex As Exception
+      RegistryHelper.ShowError(Me.Name, ex)
+    End Try
+
+    ReconView.Close()
+    ReconView.Dispose()
+
+  End Sub
+
+  Private Sub OnAddGroupClick(ByVal sender As Object, ByVal e As EventArgs)
+
+    Try
+      Dim thmpnlsview As EntryDialog
+      Dim thmpnls As MainWindow
+      Dim firstfilename As String
+
+      If IsReconcileAvailable() Then
+
+        If TrackData Is Nothing Then
+          Me.TrackData = New MainWindow(Nothing)
+        End If
+
+        ' An empty TrackData is edited in place. Otherwise the dialog gets a new MainWindow.
+        If TrackData.Entries.Count = 0 Then
+          thmpnls = TrackData
+        Else
+          thmpnls = New MainWindow(Nothing)
+        End If
+
+        thmpnlsview = New EntryDialog(thmpnls)
+
+        If thmpnlsview.ShowDialog(Me) = DialogResult.OK Then
+
+          firstfilename = thmpnlsview.EntryName
+          With thmpnls
+
+            .DefaultTitle = thmpnlsview.EntryName
+            .PhotoCount = 0
+            .PageIndex = .SelectedCount
+            .Entries.Add(thmpnls, thmpnls.SessionKey, Nothing, Nothing)
+            .Recalculate(thmpnls)
+            .SourcePath = String.Empty
+            .TargetPath = String.Empty
+            .Caption = String.Empty
+            .FilterMode = 0
+
+          End With
+
+          ProgressBar.Value += 1
+          ProgressBar.Refresh()
+
+          TrackData.Recalculate(TrackData)
+
+          If AppState.IsTrialExpired Then
+            ShowTrialReminder()
+          End If
+
+          MatchMenuItem.Enabled = True
+          MatchButton.Enabled = True
+
+        End If
+
+      End If
+    Catch ex As Exception
+      RegistryHelper.ShowError(Me.Name, ex)
+    Finally
+      ProgressBar.Visible = False
+      ProgressTextLabel.Visible = False
+      Me.Cursor = Cursors.Default
+
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' Leaving the box hands Enter back to the form. The command runs only while _isBusy is set.
+  ''' </summary>
+  Private Sub OnEditLeave(ByVal sender As Object, ByVal e As EventArgs)
+    If _isBusy Then
+      Me.ExecuteCommand(ResourceStrings.GetString(1106036042), New Object() {EditTextBox.Text})
+      AcceptButton = Nothing
+    End If
+  End Sub
+
+  ''' <summary>
+  ''' While the box has focus, Enter triggers ApplyButton.
+  ''' </summary>
+  Private Sub OnEditEnter(ByVal sender As Object, ByVal e As EventArgs)
+    AcceptButton = ApplyButton
+  End Sub
+
+  Private Function ExportZipArchive(ByVal fileName As String) As String
+    Dim tempFile As String
+    Dim row As Short
+    Dim trackFormat As String
+    Dim zip As ZipFile
+    Dim logo As Image
+    Dim leg As TrackFormatHelpers.TrackLeg
+    Dim thumb As Bitmap
+    Dim source As Bitmap
+    Dim reader As ExifReader
+    Dim thumbHeight As Integer
+    Dim thumbWidth As Integer
+    Dim g As Graphics
+
+    Try
+      Me.Cursor = Cursors.WaitCursor
+
+      ProgressBar.Visible = True
+      ' The maximum is rows + 5 and the bar starts at 1. With 10 rows the maximum is 15, the bar
+      ' reads 11 after the rows, and 14 after a successful track write.
+      ProgressBar.Maximum = DataGridView.RowCount + 4 + 1
+      ProgressBar.Value = 1
+
+      ProgressTextLabel.Text = ResourceStrings.GetString(1106036089)
+      ProgressTextLabel.Visible = True
+      ProgressTextLabel.Refresh()
+
+      _tagList.Clear()
+
+      ' With no name given, the archive goes to a fixed name in the temp folder.
+      If fileName = String.Empty Then
+        fileName = My.Computer.FileSystem.SpecialDirectories.Temp & ResourceStrings.GetString(1106035973)
+      End If
+
+      ' Any existing file is deleted first, so the archive holds only this export's entries.
+      If My.Computer.FileSystem.FileExists(fileName) Then
+        My.Computer.FileSystem.DeleteFile(fileName)
+      End If
+
+      zip = New ZipFile(fileName)
+
+      For row = 0 To DataGridView.RowCount - 1
+        tempFile = CStr(DataGridView.Rows(row).Cells(ResourceStrings.GetString(1106048911)).Value)
+
+        If Not ImageCollection.Contains(tempFile) Then
+          reader = New ExifReader
+          reader.RunExifTool(tempFile, Me)
+          ImageCollection.Add(reader, tempFile)
+        Else
+          reader = CType(ImageCollection.Item(tempFile), ExifReader)
+        End If
+
+        ' Thumbnails are made only for rows whose latitude and longitude tags are longer than 3
+        ' characters.
+        If reader._tags(7).Value.Length > 3 And reader._tags(9).Value.Length > 3 Then
+          source = reader.CreateThumbnail(tempFile)
+
+          ' The longer side is scaled to _thumbnailSize and the aspect ratio is kept. 4000x3000 at
+          ' size 160 gives 160x120, and a square image takes the Else branch.
+          If source.Width > source.Height Then
+            thumbWidth = _thumbnailSize
+            thumbHeight = CInt(_thumbnailSize * source.Height / source.Width)
+          Else
+            thumbHeight = _thumbnailSize
+            thumbWidth = CInt(_thumbnailSize * source.Width / source.Height)
+          End If
+
+          thumb = New Bitmap(thumbWidth, thumbHeight)
+          g = Graphics.FromImage(thumb)
+          g.InterpolationMode = InterpolationMode.HighQualityBicubic
+          g.DrawImage(source, 0, 0, thumbWidth, thumbHeight)
+
+          ' The temp name comes from the row's cell value, so rows with the same value write to
+          ' the same temp file.
+          tempFile = My.Computer.FileSystem.SpecialDirectories.Temp & ResourceStrings.GetString(1106047182) & DataGridView.Rows(row).Cells(ResourceStrings.GetString(1106048928)).Value
+          thumb.Save(tempFile, ImageFormat.Jpeg)
+          zip.AddFile(tempFile, ResourceStrings.GetString(1106036022))
+          ' Temp files are deleted only after zip.Save, because entries are read from them when
+          ' the archive is saved.
+          _tagList.Add(tempFile)
+
+          source.Dispose()
+          thumb.Dispose()
+        End If
+
+        ProgressBar.Value += 1
+        ProgressBar.Refresh()
+        Application.DoEvents()
+      Next
+
+      logo = AppStrings.GetLogoImage()
+      tempFile = My.Computer.FileSystem.SpecialDirectories.Temp & ResourceStrings.GetString(1106036026)
+      logo.Save(tempFile, ImageFormat.Png)
+      zip.AddFile(tempFile, ResourceStrings.GetString(1106036434))
+      _tagList.Add(tempFile)
+
+      tempFile = My.Computer.FileSystem.SpecialDirectories.Temp & ResourceStrings.GetString(1106050751)
+      trackFormat = ResourceStrings.GetString(1106036422)
+
+      AppState.IsInitialized = False
+      ' The state is set before WriteFile, which receives this form. It returns to Idle below,
+      ' whether or not an exception occurred.
+      _archiveState = ArchiveState.Exporting
+
+      leg = New TrackFormatHelpers.TrackLeg(tempFile, trackFormat, TrackData, TrackFormatHelpers.LegKind.Kml, False)
+
+      If leg.WriteFile(Me) Then
+        ProgressBar.Value = ProgressBar.Maximum - 1
+        ProgressBar.Refresh()
+      End If
+
+      ' The track file is added even when WriteFile returns False.
+      zip.AddFile(tempFile, String.Empty)
+      _tagList.Add(tempFile)
+
+      zip.Save()
+      zip.Dispose()
+
+      For Each tempFile In _tagList
+        My.Computer.FileSystem.DeleteFile(tempFile)
+      Next
+
+    Catch ex As Exception
+      RegistryHelper.ShowError(Me.Name, ex)
+      ' An empty return value tells the caller the export failed.
+      fileName = String.Empty
+    End Try
+
+    _archiveState = ArchiveState.Idle
+
+    ProgressBar.Visible = False
+    ProgressTextLabel.Visible = False
+    Me.Cursor = Cursors.Default
+
+    Return fileName
+  End Function
+
+  Private Sub OnBrowseExportClick(ByVal sender As Object, ByVal e As EventArgs)
+    If IsReconcileAvailable() Then
+      ExportSaveFileDialog.InitialDirectory = RegistryHelper.GetDocumentsFolder()
+      If ExportSaveFileDialog.ShowDialog() = DialogResult.OK Then
+        ExportZipArchive(ExportSaveFileDialog.FileName)
+      End If
+    End If
+  End Sub
+
+#End Region
+
+End Class
