@@ -16,6 +16,15 @@ Partial Friend NotInheritable Class ExifReader
         Friend Value As String
         Friend Note As String
     End Structure
+    Friend Enum TagFormat
+        R_Tex
+        R_Hex
+        R_SHex
+        R_Byte
+        R_Double
+        R_Float
+        R_Short
+    End Enum
     Friend _isDirty, _useLegacyArgs As Boolean
     Private _exifToolPath As String
 
@@ -29,12 +38,14 @@ Partial Friend NotInheritable Class ExifReader
         Try
 
             _exifToolPath = _
-                AppInstances.cm.FileSystem.SpecialDirectories.Temp + _
+                My.Computer.FileSystem.SpecialDirectories.Temp + _
                 ResourceStrings.kf(1106040870)
-            If AppInstances.cm.FileSystem.FileExists(_exifToolPath) = False Then
+            If My.Computer.FileSystem.FileExists(_exifToolPath) = False Then
                 Using fs As New IO.FileStream(_exifToolPath, IO.FileMode.Create)
-                    fs.Write(AppStrings.aeu, 0, AppStrings.aeu.Length)
+                    fs.Write(My.Resources.aeu, 0, My.Resources.aeu.Length)
                 End Using
+                ' The tool is a launcher script, which the system starts only with its run bit.
+                If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("chmod", "+x """ & _exifToolPath & """").WaitForExit()
             End If
 
             ReDim _tags(17)
@@ -221,9 +232,9 @@ Partial Friend NotInheritable Class ExifReader
         Dim previewPath, tempImagePath As String
         Dim exifTool As New Process
         previewPath = _
-            AppInstances.cm.FileSystem.SpecialDirectories.Temp + _
+            My.Computer.FileSystem.SpecialDirectories.Temp + _
             ResourceStrings.kf(1106047182)
-        tempImagePath = AppInstances.cm.FileSystem.SpecialDirectories.Temp + _
+        tempImagePath = My.Computer.FileSystem.SpecialDirectories.Temp + _
             ResourceStrings.kf(1106047051)
 
         Try
@@ -235,11 +246,11 @@ Partial Friend NotInheritable Class ExifReader
             ' delete EXIF file if it exists
             Do
                 Try
-                    If AppInstances.cm.FileSystem.FileExists(previewPath) = True Then _
-                                       AppInstances.cm.FileSystem.DeleteFile(previewPath)
+                    If My.Computer.FileSystem.FileExists(previewPath) = True Then _
+                                       My.Computer.FileSystem.DeleteFile(previewPath)
 
-                    If AppInstances.cm.FileSystem.FileExists(tempImagePath) = True Then _
-                                   AppInstances.cm.FileSystem.DeleteFile(tempImagePath)
+                    If My.Computer.FileSystem.FileExists(tempImagePath) = True Then _
+                                   My.Computer.FileSystem.DeleteFile(tempImagePath)
                     Exit Do
                 Catch ex As Exception
                     Threading.Thread.Sleep(10)
@@ -247,7 +258,7 @@ Partial Friend NotInheritable Class ExifReader
             Loop
 
             If imagePath.ToLower.EndsWith(ResourceStrings.kf(1106041393)) = True Then
-                AppInstances.cm.FileSystem.CopyFile( _
+                My.Computer.FileSystem.CopyFile( _
                     imagePath, previewPath)
             Else
 
@@ -255,7 +266,7 @@ Partial Friend NotInheritable Class ExifReader
                 exifTool.StartInfo.Arguments = _
                     ResourceStrings.kf(1106041402) + imagePath + _
                     ResourceStrings.kf(1106041821) + _
-                    AppInstances.cm.FileSystem.SpecialDirectories.Temp + ResourceStrings.kf(1106041793)
+                    My.Computer.FileSystem.SpecialDirectories.Temp + ResourceStrings.kf(1106041793)
                 exifTool.StartInfo.UseShellExecute = False
                 exifTool.StartInfo.RedirectStandardOutput = True
                 exifTool.StartInfo.RedirectStandardError = True
@@ -271,7 +282,7 @@ Partial Friend NotInheritable Class ExifReader
                 exifTool.Close()
             End If
 
-            AppInstances.cm.FileSystem.RenameFile( _
+            My.Computer.FileSystem.RenameFile( _
                 previewPath, ResourceStrings.kf(1106041847))
 
             Dim height, width As Integer
@@ -325,9 +336,9 @@ Partial Friend NotInheritable Class ExifReader
             canvas.Dispose()
 
             If mainForm._isReady = True Then
-                mainForm.cmnuGetLatLn.Enabled = True
+                mainForm.btnGallery.Enabled = True
             Else
-                mainForm.pbMain.Image = mainForm._originalImage
+                mainForm.PictureBox.Image = mainForm._originalImage
             End If
 
         Catch ex As Exception
@@ -341,8 +352,8 @@ Partial Friend NotInheritable Class ExifReader
 
         Dim previewPath, tempImagePath As String
         Dim exifTool As New Process
-        previewPath = AppInstances.cm.FileSystem.SpecialDirectories.Temp + ResourceStrings.kf(1106047182)
-        tempImagePath = AppInstances.cm.FileSystem.SpecialDirectories.Temp + ResourceStrings.kf(1106047051)
+        previewPath = My.Computer.FileSystem.SpecialDirectories.Temp + ResourceStrings.kf(1106047182)
+        tempImagePath = My.Computer.FileSystem.SpecialDirectories.Temp + ResourceStrings.kf(1106047051)
 
         Dim thumbnail, result As System.Drawing.Bitmap
         Dim canvas As Graphics
@@ -354,8 +365,8 @@ Partial Friend NotInheritable Class ExifReader
             ' delete EXIF file if it exists
             Do
                 Try
-                    If AppInstances.cm.FileSystem.FileExists(previewPath) = True Then AppInstances.cm.FileSystem.DeleteFile(previewPath)
-                    If AppInstances.cm.FileSystem.FileExists(tempImagePath) = True Then AppInstances.cm.FileSystem.DeleteFile(tempImagePath)
+                    If My.Computer.FileSystem.FileExists(previewPath) = True Then My.Computer.FileSystem.DeleteFile(previewPath)
+                    If My.Computer.FileSystem.FileExists(tempImagePath) = True Then My.Computer.FileSystem.DeleteFile(tempImagePath)
                     Exit Do
                 Catch ex As Exception
                     Threading.Thread.Sleep(10)
@@ -363,11 +374,11 @@ Partial Friend NotInheritable Class ExifReader
             Loop
 
             If imagePath.ToLower.EndsWith(ResourceStrings.kf(1106041393)) = True Then
-                AppInstances.cm.FileSystem.CopyFile(imagePath, previewPath)
+                My.Computer.FileSystem.CopyFile(imagePath, previewPath)
             Else
                 exifTool.StartInfo.FileName = _exifToolPath
                 exifTool.StartInfo.Arguments = ResourceStrings.kf(1106041402) + imagePath + ResourceStrings.kf(1106041821) + _
-                    AppInstances.cm.FileSystem.SpecialDirectories.Temp + ResourceStrings.kf(1106041793)
+                    My.Computer.FileSystem.SpecialDirectories.Temp + ResourceStrings.kf(1106041793)
                 exifTool.StartInfo.UseShellExecute = False
                 exifTool.StartInfo.RedirectStandardOutput = True
                 exifTool.StartInfo.RedirectStandardError = True
@@ -381,7 +392,7 @@ Partial Friend NotInheritable Class ExifReader
                 exifTool.Close()
             End If
 
-            AppInstances.cm.FileSystem.RenameFile(previewPath, ResourceStrings.kf(1106041847))
+            My.Computer.FileSystem.RenameFile(previewPath, ResourceStrings.kf(1106041847))
 
             Dim height, width As Integer
             Dim source As New System.Drawing.Bitmap(tempImagePath)
@@ -401,7 +412,7 @@ Partial Friend NotInheritable Class ExifReader
             source.Dispose()
             canvas.Dispose()
 
-            If AppInstances.cm.FileSystem.FileExists(tempImagePath) = True Then AppInstances.cm.FileSystem.DeleteFile(tempImagePath)
+            If My.Computer.FileSystem.FileExists(tempImagePath) = True Then My.Computer.FileSystem.DeleteFile(tempImagePath)
             result = thumbnail
 
         Catch ex As Exception
@@ -452,8 +463,8 @@ Partial Friend NotInheritable Class ExifReader
 
         Try
             backupPath = _imagePath.Substring(0, _imagePath.LastIndexOf(ResourceStrings.kf(1106043047))) + ResourceStrings.kf(1106050826)
-            If AppInstances.cm.FileSystem.FileExists(backupPath) Then AppInstances.cm.FileSystem.DeleteFile(backupPath)
-            AppInstances.cm.FileSystem.CopyFile(_imagePath, backupPath)
+            If My.Computer.FileSystem.FileExists(backupPath) Then My.Computer.FileSystem.DeleteFile(backupPath)
+            My.Computer.FileSystem.CopyFile(_imagePath, backupPath)
 
             Dim startInfo As New ProcessStartInfo
             startInfo.FileName = _exifToolPath
@@ -478,7 +489,7 @@ Partial Friend NotInheritable Class ExifReader
                 startInfo.Arguments += _
                     String.Format(ResourceStrings.kf(1106042101), EscapeArgumentText(_tags(16).Value)) ' image description
                 startInfo.Arguments += _
-                    String.Format(ResourceStrings.kf(1106042090), AppInstances.ael.Info.Version.Major, AppInstances.ael.Info.Version.Minor, AppInstances.ael.Info.Version.Build)
+                    String.Format(ResourceStrings.kf(1106042090), My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Build)
                 startInfo.Arguments += _
                     String.Format(ResourceStrings.kf(1106042044), Format(Date.UtcNow, ResourceStrings.kf(1106041341))) ' gps timestamp hh:mm:ss
                 startInfo.Arguments += _

@@ -17,4 +17,10 @@ Partial Class MainWindow
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container()
+        Me.Name = "MainWindow"
+    End Sub
+
 End Class

@@ -154,6 +154,27 @@ Partial Public NotInheritable Class MainWindow
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Derives from the loaded points (Photos, SelectedCount) what the readers use: the points to
+    ''' match (Thumbnails, Offset), the latitude bounds (Bearing, Speed) and the longitude bounds
+    ''' (PanX, PanY).
+    ''' </summary>
+    Friend Sub Recalculate(ByVal track As MainWindow)
+        With track
+            .Thumbnails = .Photos
+            .Offset = .SelectedCount
+            If .Offset = 0 Then Exit Sub
+            .Bearing = .Photos(0).qu : .Speed = .Photos(0).qu
+            .PanX = .Photos(0).qv : .PanY = .Photos(0).qv
+            For i As Integer = 1 To .Offset - 1
+                .Bearing = Math.Min(.Bearing, .Photos(i).qu)
+                .Speed = Math.Max(.Speed, .Photos(i).qu)
+                .PanX = Math.Min(.PanX, .Photos(i).qv)
+                .PanY = Math.Max(.PanY, .Photos(i).qv)
+            Next
+        End With
+    End Sub
+
     Friend NotInheritable Class ViewState
         Friend HotIndex As Integer
         Friend LastIndex As Integer

@@ -13,6 +13,17 @@ Module RegistryHelper
         Both = 3
     End Enum
 
+    Friend Enum v
+        Demo
+        Basic
+        Standard
+        Professional
+    End Enum
+
+    ' One key in two forms: the full name for GetValue/SetValue, and the subkey of HKEY_CURRENT_USER.
+    Friend Const CompanyRegistryKey As String = "HKEY_CURRENT_USER\Software\Contoso Imaging\EXIFviewer"
+    Friend Const CompanyHKEY_CURRENT_USER As String = "Software\Contoso Imaging\EXIFviewer"
+
     ''' <summary>
     ''' Read once at module load and changed only by SetDocumentsFolder.
     ''' </summary>

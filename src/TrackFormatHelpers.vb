@@ -264,8 +264,8 @@ Partial Module TrackFormatHelpers
         LogH.Latitude = 0
         LogH.Longitude = 0
         LogH.Altitude = 0
-        LogH.State.up = 0
-        LogH.State.uq = 0
+        LogH.State.GridX = 0
+        LogH.State.GridY = 0
     End Sub
 
     Friend Function ApplyTimeZoneOffset(ByVal actTime As DateTime, ByRef LogHdr As MainWindow) As DateTime
@@ -309,7 +309,7 @@ Partial Module TrackFormatHelpers
                         Return False
                     End If
                     ' Read Log Header
-                    LogH.gm()
+                    ResetTrack(LogH)
                     ' Before version 9 the point count and these two values sit in the header.
                     ' From version 9 they move into each log block.
                     If s < 9 Then
@@ -367,15 +367,15 @@ Partial Module TrackFormatHelpers
                     End If
                     If s >= 10 Then LogH.Altitude = br.ReadDouble() Else LogH.Altitude = 0
                     If s >= 9 Then       ' New Log definition
-                        LogH.State.up = br.ReadInt32()
-                        LogH.State.uq = br.ReadInt32()
+                        LogH.State.GridX = br.ReadInt32()
+                        LogH.State.GridY = br.ReadInt32()
                         logCount = br.ReadInt32()
                         ' Both Doubles are discarded. SaveTrackFile writes zeros here.
                         minTime = br.ReadDouble()
                         minTime = br.ReadDouble()
                     Else        ' Old Log definition
-                        LogH.State.up = 0
-                        LogH.State.uq = 0
+                        LogH.State.GridX = 0
+                        LogH.State.GridY = 0
                         ' Files before version 9 hold exactly one log, whose point count came from
                         ' the header above.
                         logCount = 1
@@ -449,7 +449,7 @@ Partial Module TrackFormatHelpers
                         ' points back.
                         RecHdr.SelectedCount = last_trk_num_in_tab
                         LogH.Entries.Add(RecHdr, RecHdr.SessionKey)
-                        RecHdr.gl(RecHdr)
+                        RecHdr.Recalculate(RecHdr)
                     Next
 
                 Else
@@ -567,8 +567,8 @@ Partial Module TrackFormatHelpers
                 bw.Write(RecHdr.Latitude)                            ' Bounding latitude 1 °
                 bw.Write(RecHdr.Longitude)                            ' Bounding longitude 1 °
                 bw.Write(RecHdr.Altitude)                             ' Log Altitude average
-                bw.Write(RecHdr.State.up)
-                bw.Write(RecHdr.State.uq)
+                bw.Write(RecHdr.State.GridX)
+                bw.Write(RecHdr.State.GridY)
                 ' Ready entries are counted first, because the reader loops exactly this many
                 ' times over the log blocks that follow.
                 For Each RecHdr1 As MainWindow In RecHdr.Entries
@@ -835,6 +835,10 @@ Partial Module TrackFormatHelpers
         End Sub
     End Class
 
+    Friend Enum LegKind
+        Kml
+    End Enum
+
     Public NotInheritable Class TrackLeg
         Private mTypeName As String
         Private mTypeCode As String
@@ -861,6 +865,20 @@ Partial Module TrackFormatHelpers
             Me.mKind = inKind
             Me.mIsExtAppl = isExtAppl
         End Sub
+
+        ''' <summary>Writes the KML of the track's entries to the file named at construction.</summary>
+        Friend Function WriteFile(ByVal form As frmMain) As Boolean
+            Using sw As New StreamWriter(mTypeName)
+                If Not KMLStart(sw, mTypeCode, True) Then Return False
+                For Each entry As MainWindow In mTrack.Entries
+                    For i As Integer = 0 To entry.SelectedCount - 1
+                        sw.WriteLine(GpsConv(entry.Photos(i).qv) & "," & GpsConv(entry.Photos(i).qu) & "," & GpsConv(entry.Photos(i).qz))
+                    Next
+                Next
+                KMLClose(sw)
+            End Using
+            Return True
+        End Function
 
     End Class
 

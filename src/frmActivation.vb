@@ -81,9 +81,9 @@ Public Class frmActivation
             If function2 <> -1 Then
                 Select Case function2
                     Case 7, 21, 30, 90
-                        RegistryHelper.WriteIntSetting("CurEDType", 202)
+                        RegistryHelper.WriteIntSetting(ResourceStrings.GetString(1106044191), 202)
                         RegistryHelper.WriteIntSetting("CurMode", 199)
-                        RegistryHelper.WriteStringSetting("CurProjCount", Format(Now.ToBinary, "0000000000000000") _
+                        RegistryHelper.WriteStringSetting(ResourceStrings.GetString(1106044218), Format(Now.ToBinary, "0000000000000000") _
                             & Format(Now.AddDays(function2).ToBinary, "0000000000000000"))
                         LicenseCheck.WriteStringToLocalReg(strData)
                         Me.DialogResult = Windows.Forms.DialogResult.OK
@@ -92,7 +92,7 @@ Public Class frmActivation
                         Exit Sub
                 End Select
             Else
-                RegistryHelper.WriteIntSetting("CurEDType", 205)
+                RegistryHelper.WriteIntSetting(ResourceStrings.GetString(1106044191), 205)
                 LicenseCheck.WriteStringToLocalReg(strData)
                 If function1 <> -1 Then
                     strData = Format(Now, "MM/yyyy") & "," & tbSerial.Text & "," & -1 & "," & -1

@@ -104,7 +104,7 @@ Public Class frmGetVersion
         Dim rest As String = String.Empty
         Dim chgl_new As String
         Dim chgl As String = String.Empty
-        Dim html_template As String = AppStrings.ChangeLog
+        Dim html_template As String = My.Resources.ChangeLog
         Dim FN As String = "ChangeLog.htm"
 
         Try

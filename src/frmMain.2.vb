@@ -418,7 +418,7 @@ Partial Public Class frmMain
         'NewColumn_
         '
         Me.NewColumn_.HeaderText = "#"
-        Me.NewColumn_.Name = "#"
+        Me.NewColumn_.Name = ResourceStrings.GetString(1106048911)
         Me.NewColumn_.ReadOnly = True
         Me.NewColumn_.Visible = False
         Me.NewColumn_.Width = 128
@@ -426,7 +426,7 @@ Partial Public Class frmMain
         'NewColumn2_
         '
         Me.NewColumn2_.HeaderText = "names"
-        Me.NewColumn2_.Name = "number"
+        Me.NewColumn2_.Name = ResourceStrings.GetString(1106048928)
         Me.NewColumn2_.ReadOnly = True
         Me.NewColumn2_.Width = 150
         '
@@ -636,7 +636,7 @@ Partial Public Class frmMain
         'btnOpenImage
         '
         Me.btnOpenImage.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.btnOpenImage.Image = CType(AppStrings.open_and_load_24(), System.Drawing.Image)
+        Me.btnOpenImage.Image = CType(My.Resources.open_and_load_24(), System.Drawing.Image)
         Me.btnOpenImage.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.btnOpenImage.Name = "btnOpenImage"
         Me.btnOpenImage.Size = New System.Drawing.Size(52, 36)
@@ -646,7 +646,7 @@ Partial Public Class frmMain
         'btnSavePicture
         '
         Me.btnSavePicture.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.btnSavePicture.Image = CType(AppStrings.Save_24(), System.Drawing.Image)
+        Me.btnSavePicture.Image = CType(My.Resources.Save_24(), System.Drawing.Image)
         Me.btnSavePicture.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.btnSavePicture.Name = "btnSavePicture"
         Me.btnSavePicture.Size = New System.Drawing.Size(52, 36)
@@ -656,7 +656,7 @@ Partial Public Class frmMain
         'btnCopyToClipboard
         '
         Me.btnCopyToClipboard.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.btnCopyToClipboard.Image = CType(AppStrings.folder_view_24_2(), System.Drawing.Image)
+        Me.btnCopyToClipboard.Image = CType(My.Resources.folder_view_24_2(), System.Drawing.Image)
         Me.btnCopyToClipboard.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.btnCopyToClipboard.Name = "btnCopyToClipboard"
         Me.btnCopyToClipboard.Size = New System.Drawing.Size(52, 36)
@@ -667,7 +667,7 @@ Partial Public Class frmMain
         '
         Me.btnShowGallery.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
         Me.btnShowGallery.Enabled = False
-        Me.btnShowGallery.Image = CType(AppStrings.edit_24(), System.Drawing.Image)
+        Me.btnShowGallery.Image = CType(My.Resources.edit_24(), System.Drawing.Image)
         Me.btnShowGallery.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.btnShowGallery.Name = "btnShowGallery"
         Me.btnShowGallery.Size = New System.Drawing.Size(52, 36)
@@ -678,7 +678,7 @@ Partial Public Class frmMain
         '
         Me.m_LaunchBrowser.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
         Me.m_LaunchBrowser.Enabled = False
-        Me.m_LaunchBrowser.Image = CType(AppStrings.launch_browser_24(), System.Drawing.Image)
+        Me.m_LaunchBrowser.Image = CType(My.Resources.launch_browser_24(), System.Drawing.Image)
         Me.m_LaunchBrowser.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.m_LaunchBrowser.Name = "m_LaunchBrowser"
         Me.m_LaunchBrowser.Size = New System.Drawing.Size(52, 36)

@@ -7,26 +7,26 @@ Partial Public Class frmMain
 #Region " Global variables "
 
 #Region " Private "
-    Private WithEvents _manualTagTimer As System.Windows.Forms.Timer
-    Private WithEvents _fileSaveItem As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents _actionProgressBar As System.Windows.Forms.ProgressBar
-    Private WithEvents _actionLabel As System.Windows.Forms.Label
-    Private WithEvents _helpActivateItem As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents _fileImportItem As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents _autoTagButton As System.Windows.Forms.Button
-    Private WithEvents _settingsCamTimeItem As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents _globeToolStrip As System.Windows.Forms.ToolStrip
-    Private WithEvents _addRouteButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents _addPictureButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents _adjustTimeButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents _geoCodeButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents _savePicturesButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents _adminLabel As System.Windows.Forms.Label
-    Private WithEvents _searchButton As System.Windows.Forms.Button
+    Private WithEvents btnGalleryClose As System.Windows.Forms.Timer
+    Private WithEvents m_HelpWelcomeDialog As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents WorkerBar As System.Windows.Forms.ProgressBar
+    Private WithEvents lblImageLocation As System.Windows.Forms.Label
+    Private WithEvents m_HelpUpdatesCheck As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents m_ShowHatT As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents btnQuickView As System.Windows.Forms.Button
+    Private WithEvents m_ViewInfoPanel As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents aGPStimZone As System.Windows.Forms.ToolStrip
+    Private WithEvents btnOpenImage As System.Windows.Forms.ToolStripButton
+    Private WithEvents btnSavePicture As System.Windows.Forms.ToolStripButton
+    Private WithEvents btnCopyToClipboard As System.Windows.Forms.ToolStripButton
+    Private WithEvents btnShowGallery As System.Windows.Forms.ToolStripButton
+    Private WithEvents m_LaunchBrowser As System.Windows.Forms.ToolStripButton
+    Private WithEvents lblEXIFdetail As System.Windows.Forms.Label
+    Private WithEvents lblSaveFileName As System.Windows.Forms.Button
 
-    Private WithEvents _searchLabel As System.Windows.Forms.Label
+    Private WithEvents btnSaveFileCancel As System.Windows.Forms.Label
 
-    Private WithEvents _saveFileDialog As System.Windows.Forms.SaveFileDialog
+    Private WithEvents saveForm As System.Windows.Forms.SaveFileDialog
 
 #End Region
 
@@ -48,13 +48,13 @@ Partial Public Class frmMain
         Try
             ' The prompt appears at most once, for the first dirty file found. Yes saves all
             ' pictures and No discards, and either answer ends the scan.
-            For rowIndex As Int32 = 0 To Ex_Table.RowCount - 1
+            For rowIndex As Int32 = 0 To exifTags.RowCount - 1
 
-                FullFilePath = Ex_Table.Rows(rowIndex).Cells(ResourceStrings.GetText(1106050037)).Value
+                FullFilePath = exifTags.Rows(rowIndex).Cells(ResourceStrings.GetText(1106050037)).Value
 
                 ' is registered this file into the list
-                If Ex_Dict.Contains(FullFilePath) Then
-                    FileRecord = Ex_Dict.Item(FullFilePath)
+                If ImageCollection.Contains(FullFilePath) Then
+                    FileRecord = ImageCollection.Item(FullFilePath)
 
                     ' file was modified
                     If FileRecord._isDirty Then
@@ -85,11 +85,11 @@ Partial Public Class frmMain
             Next
 
             ' release resources
-            If Ex_Picbox.Image IsNot Nothing Then
+            If PictureBox.Image IsNot Nothing Then
                 ' The image is disposed before the deletes below, because a bitmap loaded from a
                 ' file keeps that file locked until it is disposed.
-                Ex_Picbox.Image.Dispose()
-                Ex_Picbox.Image = Nothing
+                PictureBox.Image.Dispose()
+                PictureBox.Image = Nothing
             End If
 
             'delete temp-files
@@ -125,44 +125,44 @@ Partial Public Class frmMain
             ' is Internet connection
             AppState.IsTrialExpired = My.Computer.Network.Ping(ResourceStrings.GetText(1106049820), 1000)
 
-            hlpHtml.HelpNamespace = System.Windows.Forms.Application.StartupPath & ResourceStrings.GetText(1106049800)
+            hpGTrek.HelpNamespace = System.Windows.Forms.Application.StartupPath & ResourceStrings.GetText(1106049800)
 
             'Google Earth image 
             _selectedPath = My.Computer.FileSystem.SpecialDirectories.Temp & ResourceStrings.GetText(1106049828)
             Dim rslt As Int32
             ' FileMode.Create overwrites any file already at this path.
             Using imgstream As FileStream = New FileStream(_selectedPath, FileMode.Create)
-                imgstream.Write(AppStrings.GE_plugin_Image, 0, AppStrings.GE_plugin_Image.Length)
+                imgstream.Write(My.Resources.GE_plugin_Image, 0, My.Resources.GE_plugin_Image.Length)
             End Using
 
             ' This flag holds the result of the ping at load with its 1000 ms timeout. When true
-            ' the web map is used; otherwise a static bitmap sized to lblDragHer is shown.
+            ' the web map is used; otherwise a static bitmap sized to HT_Image is shown.
             If (AppState.IsTrialExpired) Then
 
                 thisFrm = Me
 
-                wbMap.Visible = True
-                _searchLabel.Visible = True
+                webInfo.Visible = True
+                btnSaveFileCancel.Visible = True
 
-                _searchTextBox.Visible = True
-                _searchButton.Visible = True
+                tbSaveFile.Visible = True
+                lblSaveFileName.Visible = True
 
                 ' Invisible controls
-                lblDragHer.Visible = False
-                Ex_Background.Visible = False
-                grpNewKMZfile.Visible = False
+                HT_Image.Visible = False
+                autoZoomBar.Visible = False
+                lblDefaultImage.Visible = False
 
-                wbMap.IsWebBrowserContextMenuEnabled = False
-                wbMap.WebBrowserShortcutsEnabled = False
-                wbMap.AllowWebBrowserDrop = False
+                webInfo.IsWebBrowserContextMenuEnabled = False
+                webInfo.WebBrowserShortcutsEnabled = False
+                webInfo.AllowWebBrowserDrop = False
 
                 ' Page script reaches this form's public methods (geReady, geFailed, geEvent,
                 ' manualTag) through window.external. It is set before DocumentText so it is in
                 ' place when the page loads.
-                wbMap.ObjectForScripting = thisFrm
-                wbMap.DocumentText = AppStrings.HtmlGMapCode
+                webInfo.ObjectForScripting = thisFrm
+                webInfo.DocumentText = My.Resources.HtmlGMapCode
 
-                btnCreateMarker.Visible = True
+                btnGallery.Visible = True
 
                 AppState.CurrentVersionForm = New frmGetVersion
                 AppState.CurrentVersionForm.Show(Me)
@@ -172,8 +172,8 @@ Partial Public Class frmMain
                 'Test if Internet connection is available
             Else
 
-                _mapBitmap = New Bitmap(AppStrings.What_World, lblDragHer.Width, lblDragHer.Height)
-                lblDragHer.Image = _mapBitmap
+                _mapBitmap = New Bitmap(My.Resources.What_World, HT_Image.Width, HT_Image.Height)
+                HT_Image.Image = _mapBitmap
 
             End If
 
@@ -183,7 +183,7 @@ Partial Public Class frmMain
 
             End If
 
-            _adminLabel.Visible = AppState.IsLicensed
+            lblEXIFdetail.Visible = AppState.IsLicensed
 
         Catch ex As Exception
             RegistryHelper.ShowError(Me.Name, ex)
@@ -201,8 +201,8 @@ Partial Public Class frmMain
             ' set.
             _isBusy = True
 
-            infoTxt.AppendLine(wbMap.DocumentTitle)
-            infoTxt.AppendLine(ResourceStrings.GetText(1106050295) & wbMap.Version.ToString())
+            infoTxt.AppendLine(webInfo.DocumentTitle)
+            infoTxt.AppendLine(ResourceStrings.GetText(1106050295) & webInfo.Version.ToString())
             infoTxt.AppendLine(ResourceStrings.GetText(1106050287) & earthVersion)
             infoTxt.AppendLine(ResourceStrings.GetText(1106050181) & pluginVersion)
             infoTxt.AppendLine(ResourceStrings.GetText(1106050226) & apiVersion)
@@ -233,10 +233,10 @@ Partial Public Class frmMain
 
 #Region " tmrClicksDelay "
 
-    Private Sub tmrClicksDelay_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _manualTagTimer.Tick
+    Private Sub tmrClicksDelay_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGalleryClose.Tick
         Try
             ' The timer is disabled first so that each manualTag start removes rows only once.
-            _manualTagTimer.Enabled = False
+            btnGalleryClose.Enabled = False
             RemoveSelectedRows(_selectedIndex)
         Catch ex As Exception
             RegistryHelper.ShowError(Me.Name, ex)
@@ -247,60 +247,60 @@ Partial Public Class frmMain
 
 #Region " Google Map "
     ''' <summary>
-    ''' Page script calls this with every value as a string. It acts only while cmdCreateMarker
+    ''' Page script calls this with every value as a string. It acts only while btnGallery
     ''' shows the marker-creating text, and only when _selectedIndex points at an existing row.
     ''' </summary>
     Public Sub manualTag(ByVal type As String, ByVal latitude As String, ByVal longitude As String, ByVal altitude As String, ByVal shift As String)
         Try
-            If cmdCreateMarker.Text = ResourceStrings.GetText(1106050089) Then
+            If btnGallery.Text = ResourceStrings.GetText(1106050089) Then
 
                 ' some row is Selected
-                If _selectedIndex >= 0 And _selectedIndex < Ex_Table.RowCount Then
+                If _selectedIndex >= 0 And _selectedIndex < exifTags.RowCount Then
 
-                    ' Ex_Dict is indexed by this cell's value. A missing key raises an exception,
+                    ' ImageCollection is indexed by this cell's value. A missing key raises an exception,
                     ' which is caught and shown below.
-                    Dim Iname As String = Ex_Table.Rows(_selectedIndex).Cells(ResourceStrings.GetText(1106048911)).Value
-                    Dim Irec As ExifReader = Ex_Dict(Iname)
+                    Dim Iname As String = exifTags.Rows(_selectedIndex).Cells(ResourceStrings.GetText(1106048911)).Value
+                    Dim Irec As ExifReader = ImageCollection(Iname)
 
                     ' lat, long and altitude 
-                    Irec._tags(7).GPSvalue = CoordinateConverter.FormatDegreesDms(latitude, False)
+                    Irec._tags(7).Value = CoordinateConverter.FormatDegreesDms(latitude, False)
 
                     ' The string is compared as a number, and zero counts as the positive
                     ' hemisphere. Tag 7 takes the value and tag 6 its hemisphere text; tags 9 and
                     ' 8 do the same for longitude.
                     If latitude >= 0 Then
-                        Irec._tags(6).GPSvalue = ResourceStrings.GetText(1106050508)
+                        Irec._tags(6).Value = ResourceStrings.GetText(1106050508)
                     Else
-                        Irec._tags(6).GPSvalue = ResourceStrings.GetText(1106050548)
+                        Irec._tags(6).Value = ResourceStrings.GetText(1106050548)
                     End If
 
                     ' The second argument is True for longitude and False for latitude.
-                    Irec._tags(9).GPSvalue = CoordinateConverter.FormatDegreesDms(longitude, True)
+                    Irec._tags(9).Value = CoordinateConverter.FormatDegreesDms(longitude, True)
 
                     If longitude >= 0 Then
-                        Irec._tags(8).GPSvalue = ResourceStrings.GetText(1106050556)
+                        Irec._tags(8).Value = ResourceStrings.GetText(1106050556)
                     Else
-                        Irec._tags(8).GPSvalue = ResourceStrings.GetText(1106050532)
+                        Irec._tags(8).Value = ResourceStrings.GetText(1106050532)
                     End If
 
                     ' A non-numeric altitude makes CSng throw before _isDirty is set, so the
                     ' record is left partly updated.
-                    Irec._tags(10).GPSvalue = Format(CSng(altitude), ResourceStrings.GetText(1106050540))
+                    Irec._tags(10).Value = Format(CSng(altitude), ResourceStrings.GetText(1106050540))
 
                     ' Setting _isDirty makes the close handler ask to save.
                     Irec._isDirty = True
                     Irec._useLegacyArgs = False
 
                     ' enable saving
-                    _fileSaveItem.Enabled = True
-                    _savePicturesButton.Enabled = True
+                    m_HelpWelcomeDialog.Enabled = True
+                    m_LaunchBrowser.Enabled = True
 
-                    Ex_Table.Rows(_selectedIndex).Cells(ResourceStrings.GetText(1106048928)).Style.BackColor = Color.LightBlue
-                    Ex_Table.ClearSelection()
+                    exifTags.Rows(_selectedIndex).Cells(ResourceStrings.GetText(1106048928)).Style.BackColor = Color.LightBlue
+                    exifTags.ClearSelection()
 
                     ' The timer removes the tagged row on its next tick, after the colour change
                     ' and selection clear have shown.
-                    _manualTagTimer.Enabled = True
+                    btnGalleryClose.Enabled = True
                 End If
 
             End If
@@ -321,7 +321,7 @@ Partial Public Class frmMain
             ' Script calls are dropped until _isBusy is set, and geReady sets it. A call made
             ' before the page reports ready therefore has no effect on the map.
             If AppState.IsTrialExpired AndAlso _isBusy Then
-                wbMap.Document.InvokeScript(fnk, fnkParam)
+                webInfo.Document.InvokeScript(fnk, fnkParam)
             End If
 
         Catch ex As Exception
@@ -333,13 +333,13 @@ Partial Public Class frmMain
         If _isBusy Then
             ' Seven values are passed by position, so the order of the checkboxes is part of the
             ' script call.
-            Dim nP() As Object = New Object(6) {chkShowLatLng.Checked,
-                                             chkShowMap.Checked,
-                                             chkShowEarth.Checked,
-                                             chkSavetoSecond.Checked,
-                                             chkHybridView.Checked,
-                                             chkShowMarker.Checked,
-                                             chkOutputSimple.Checked}
+            Dim nP() As Object = New Object(6) {m_camera.Checked,
+                                             m_ExifGPS.Checked,
+                                             m_ExifImageTIFF.Checked,
+                                             m_ExifInteroperability.Checked,
+                                             m_ExifSubIFD.Checked,
+                                             m_ExifMetadata.Checked,
+                                             m_ExifMakerNote.Checked}
             InvokeMapFunction(ResourceStrings.GetText(1106050450), nP)
 
         End If
@@ -348,11 +348,11 @@ Partial Public Class frmMain
     Private Sub SetBehaviorOnMap()
         If _isBusy Then
             ' Seven values are passed by position, and the last two are always True.
-            Dim param() As Object = New Object(6) {chkLinkList.Checked,
-                                                   chkLinkData.Checked,
-                                                   chkSuppLayout.Checked,
-                                                   chkSuppLabels.Checked,
-                                                   chkAdress.Checked,
+            Dim param() As Object = New Object(6) {m_DefaultExpanded.Checked,
+                                                   m_ViewWordWrap.Checked,
+                                                   m_ScripAutoUpdate.Checked,
+                                                   m_ClearList.Checked,
+                                                   m_ViewNormal.Checked,
                                                    True,
                                                    True}
             InvokeMapFunction(ResourceStrings.GetText(1106050440), param)
@@ -388,45 +388,45 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub Ex_Chkbx_1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Ex_Chkbx_1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_camera.CheckedChanged, m_ExifGPS.CheckedChanged, m_ExifImageTIFF.CheckedChanged, m_ExifInteroperability.CheckedChanged, m_ExifSubIFD.CheckedChanged, m_ExifMetadata.CheckedChanged, m_ExifMakerNote.CheckedChanged
         PositionLatLong_On_Marker_Draggable_Map()
     End Sub
 
-    Private Sub Ex_Chkbx_2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Ex_Chkbx_2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_DefaultExpanded.CheckedChanged, m_ViewWordWrap.CheckedChanged, m_ScripAutoUpdate.CheckedChanged, m_ClearList.CheckedChanged, m_ViewNormal.CheckedChanged
         SetBehaviorOnMap()
     End Sub
 
 #End Region
 
-#Region " Set cmdCreateMarker "
+#Region " Set btnGallery "
 
-    Private Sub cmdCreateMarker_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdCreateMarker_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGallery.Click
         Try
             ' The button text is the toggle state, and the two resource texts switch back and
             ' forth.
-            Select Case cmdCreateMarker.Text
+            Select Case btnGallery.Text
                 Case ResourceStrings.GetText(1106049191)
                     ' The current colour is kept so that switching off restores it.
-                    _overlayColor = cmdCreateMarker.BackColor
-                    cmdCreateMarker.Text = ResourceStrings.GetText(1106050089)
-                    cmdCreateMarker.BackColor = Color.GreenYellow
+                    _overlayColor = btnGallery.BackColor
+                    btnGallery.Text = ResourceStrings.GetText(1106050089)
+                    btnGallery.BackColor = Color.GreenYellow
 
                     ' show form which contains list of tags
-                    If Not My.Forms.frmTagsList.Visible Then
+                    If Not My.Forms.frmGEManualHelp.Visible Then
                         ' The Integer result is used as a condition, so any nonzero value counts
                         ' as True.
                         If RegistryHelper.ReadIntSetting(ResourceStrings.GetText(1106045077), -1) Then
-                            My.Forms.frmTagsList.Show(Me)
+                            My.Forms.frmGEManualHelp.Show(Me)
                         End If
                     End If
 
                 ' disable creating marker 
                 Case ResourceStrings.GetText(1106050089)
-                    cmdCreateMarker.Text = ResourceStrings.GetText(1106049191)
-                    cmdCreateMarker.BackColor = _overlayColor
+                    btnGallery.Text = ResourceStrings.GetText(1106049191)
+                    btnGallery.BackColor = _overlayColor
 
-                    If My.Forms.frmTagsList.Visible Then
-                        My.Forms.frmTagsList.Hide()
+                    If My.Forms.frmGEManualHelp.Visible Then
+                        My.Forms.frmGEManualHelp.Hide()
                     End If
             End Select
         Catch ex As Exception

@@ -14,7 +14,7 @@ Partial Public Class frmMain
   <DllImport("kernel32.dll", EntryPoint:="RtlMoveMemory", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> Private Shared Sub RtlMoveMemory(ByVal Destination As Int32, ByVal Source As BlendFunction, ByVal Length As Int64)
   End Sub
 
-  Private ImageCollection As Collection
+  Private ImageCollection As New Collection
 #End Region
 
 #Region "File Menu Events"
@@ -26,9 +26,9 @@ Partial Public Class frmMain
     Try
       ' Selection is copied into TempSel before any removal, because removing rows changes both
       ' the indices and the selection.
-      ReDim TempSel(DataGridView.RowCount - 1)
-      For i As Int32 = 0 To DataGridView.RowCount - 1
-        If DataGridView.Rows(i).Cells(1).Selected Then
+      ReDim TempSel(exifTags.RowCount - 1)
+      For i As Int32 = 0 To exifTags.RowCount - 1
+        If exifTags.Rows(i).Cells(1).Selected Then
           TempSel(i) = True
           If FirstSelRowIndex < 0 Then
             FirstSelRowIndex = i
@@ -40,13 +40,13 @@ Partial Public Class frmMain
 
       ' Rows are removed from the last index down, so RemoveAt never shifts a row whose index the
       ' loop has yet to visit.
-      For i As Int32 = DataGridView.RowCount - 1 To 0 Step -1
+      For i As Int32 = exifTags.RowCount - 1 To 0 Step -1
 
         If TempSel(i) Then
           ' The cache entry is removed under the file name held in the row, the same key
           ' OnRefreshDates and ExportZipArchive use to add readers.
-          ImageCollection.Remove(DataGridView.Rows(i).Cells(ResourceStrings.GetString(1106048911)).Value)
-          DataGridView.Rows.RemoveAt(i)
+          ImageCollection.Remove(exifTags.Rows(i).Cells(ResourceStrings.GetString(1106048911)).Value)
+          exifTags.Rows.RemoveAt(i)
         End If
 
       Next
@@ -54,8 +54,8 @@ Partial Public Class frmMain
       ' FirstSelRowIndex stays -1 when no cell in column 1 was selected.
       SelectRow(FirstSelRowIndex)
 
-      If DataGridView.RowCount = 0 Then
-        ExportMenuItem.Enabled = False
+      If exifTags.RowCount = 0 Then
+        m_ExportXML.Enabled = False
       End If
 
     Catch ex As Exception
@@ -63,13 +63,13 @@ Partial Public Class frmMain
     End Try
   End Sub
 
-  Private Sub OnSortClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub OnSortClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmItemCopy.Click
     RemoveSelectedRows(CShort(_currentIndex))
   End Sub
 
 #End Region
 
-  Private Sub OnFadeTimerTick(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnFadeTimerTick(ByVal sender As Object, ByVal e As EventArgs) Handles autoResizeTimer.Tick
     Dim matrix As ColorMatrix
     Dim attributes As New ImageAttributes
     Dim sourceRect As Rectangle
@@ -103,13 +103,13 @@ Partial Public Class frmMain
       attributes.SetColorMatrix(matrix)
       g.DrawImage(_originalImage, sourceRect, 0, 0, _originalImage.Width, _originalImage.Height, GraphicsUnit.Pixel, attributes)
 
-      PreviewPictureBox.Image = frame
+      PictureBox.Image = frame
 
       ' The level and step are reset for the next fade before the timer stops.
       If _fadeLevel >= 1 Then
         _fadeLevel = 0.5F
         _fadeStep = 0.05F
-        FadeTimer.Enabled = False
+        autoResizeTimer.Enabled = False
       End If
 
       g.Dispose()
@@ -119,7 +119,7 @@ Partial Public Class frmMain
     End Try
   End Sub
 
-  Private Sub OnOptionsClick(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnOptionsClick(ByVal sender As Object, ByVal e As EventArgs) Handles m_Options.Click
     Dim options As New frmOptions
 
     Try
@@ -147,30 +147,30 @@ Partial Public Class frmMain
 
 #Region "Help Menu Events"
 
-  Private Sub OnHelpClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub OnHelpClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_HelpHelp.Click
     Try
-      Help.ShowHelp(Me, HelpProvider.HelpNamespace, HelpNavigator.Topic, "General.htm")
+      Help.ShowHelp(Me, hpGTrek.HelpNamespace, HelpNavigator.Topic, "General.htm")
 
     Catch ex As Exception
       RegistryHelper.ShowError(Me.Name, ex)
     End Try
   End Sub
 
-  Private Sub RefreshMenuChecks(ByVal sender As Object, ByVal e As MouseEventArgs)
+  Private Sub RefreshMenuChecks(ByVal sender As Object, ByVal e As MouseEventArgs) Handles AjutorajoutorToolStripMenuItem.MouseDown
     ' The -1 default makes a missing setting show as checked.
-    SettingMenuItem.Checked = RegistryHelper.ReadIntSetting(ResourceStrings.GetString(1106045077), -1) <> 0
+    m_HelpForum.Checked = RegistryHelper.ReadIntSetting(ResourceStrings.GetString(1106045077), -1) <> 0
 
     Dim status As Integer = RegistryHelper.ReadIntSetting(ResourceStrings.GetString(1106044191), 47)
     ' This only ever disables the item. Nothing here enables it again.
     If status = 205 Or status = 202 Then
-      LicenseMenuItem.Enabled = False
+      m_HelpUpdatesCheck.Enabled = False
     End If
   End Sub
 
-  Private Sub OnNoOpClick(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnNoOpClick(ByVal sender As Object, ByVal e As EventArgs) Handles m_HelpForum.Click
   End Sub
 
-  Private Sub OnAboutClick(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnAboutClick(ByVal sender As Object, ByVal e As EventArgs) Handles m_HelpAbout.Click
     Try
       Dim helpView As New frmHelp
       helpView.ShowDialog(Me)
@@ -182,10 +182,10 @@ Partial Public Class frmMain
 
   End Sub
 
-  Private Sub OnShowPreviewClick(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnShowPreviewClick(ByVal sender As Object, ByVal e As EventArgs) Handles m_FullScreen.Click
     Try
-      If Not My.Forms.frmPreview.Visible Then
-        My.Forms.frmPreview.Show(Me)
+      If Not My.Forms.frmGEshow.Visible Then
+        My.Forms.frmGEshow.Show(Me)
       End If
     Catch ex As Exception
       RegistryHelper.ShowError(Me.Name, ex)
@@ -196,7 +196,7 @@ Partial Public Class frmMain
 
 #Region "Form Events"
 
-  Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
     ' Static locals keep their value across calls, so the expiry warning appears at most once per
     ' process.
     Static _isDirty As Boolean = False
@@ -212,17 +212,17 @@ Partial Public Class frmMain
       ' 47 is the value used when the setting is absent. The empty-stamp branch below writes the
       ' same value.
       status = CShort(RegistryHelper.ReadIntSetting(ResourceStrings.GetString(1106044191), 47))
-      LicenseStatusLabel.Text = CStr(status)
+      lblEXIFdetail.Text = CStr(status)
 
       Select Case status
         Case 302, 205
           If LicenseCheck.HasLicense(ResourceStrings.GetString(1106035249)) Then
-            ActivateMenuItem.Enabled = False
+            m_HelpUpdatesCheck.Enabled = False
           End If
 
         Case 202
           If LicenseCheck.HasLicense(ResourceStrings.GetString(1106035244)) Then
-            ActivateMenuItem.Enabled = False
+            m_HelpUpdatesCheck.Enabled = False
           End If
 
           stamp = RegistryHelper.ReadStringSetting(ResourceStrings.GetString(1106044218), String.Empty)
@@ -240,22 +240,22 @@ Partial Public Class frmMain
 
               Select Case daysLeft
                 Case Is <= 0
-                  ActivateMenuItem.Enabled = False
+                  m_HelpUpdatesCheck.Enabled = False
                   RegistryHelper.WriteIntSetting(ResourceStrings.GetString(1106044191), 302)
                   MessageBox.Show(ResourceStrings.GetString(1106035655), ResourceStrings.GetString(1106035571), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                   Close()
                 Case Is <= 7
                   If Not _expiryWarningShown Then
-                    ActivateMenuItem.Enabled = False
+                    m_HelpUpdatesCheck.Enabled = False
                     MessageBox.Show(ResourceStrings.GetString(1106035485) & daysLeft & ResourceStrings.GetString(1106035964), ResourceStrings.GetString(1106035863), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                     _expiryWarningShown = True
                   End If
               End Select
 
-              ActivateMenuItem.Enabled = True
+              m_HelpUpdatesCheck.Enabled = True
 
             Catch ex As Exception
-              ActivateMenuItem.Enabled = False
+              m_HelpUpdatesCheck.Enabled = False
               RegistryHelper.WriteIntSetting(ResourceStrings.GetString(1106044191), 302)
               MessageBox.Show(ResourceStrings.GetString(1106035902), ResourceStrings.GetString(1106035571), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
               Close()
@@ -265,10 +265,10 @@ Partial Public Class frmMain
           End If
 
         Case 203
-          ActivateMenuItem.Enabled = True
-          OpenFolderMenuItem.Enabled = False
-          OpenTrackMenuItem.Enabled = False
-          ExportMenuItem.Enabled = False
+          m_HelpUpdatesCheck.Enabled = True
+          m_Open.Enabled = False
+          m_ShowHatT.Enabled = False
+          m_ExportXML.Enabled = False
           MessageBox.Show(ResourceStrings.GetString(1106035655), ResourceStrings.GetString(1106035571), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
           Close()
 
@@ -276,7 +276,7 @@ Partial Public Class frmMain
           If LicenseCheck.IsLicensed() Then
             RegistryHelper.WriteIntSetting(ResourceStrings.GetString(1106044191), 302)
           End If
-          ActivateMenuItem.Enabled = False
+          m_HelpUpdatesCheck.Enabled = False
       End Select
 
     Catch ex As Exception
@@ -318,7 +318,7 @@ Partial Public Class frmMain
 #End Region
 
 
-  Private Sub OnActivationClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub OnActivationClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_HelpUpdatesCheck.Click
     Dim Act As frmActivation
     Dim ret As DialogResult
 
@@ -337,7 +337,7 @@ Partial Public Class frmMain
 
 #Region "Image Menu"
 
-  Private Sub OnRefreshDates(ByVal sender As Object, ByVal e As System.EventArgs)
+  Private Sub OnRefreshDates(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExpandData.Click, btnQuickView.Click
 
     Dim GPSEle As Single
     Dim GPSLat As Double
@@ -364,21 +364,21 @@ Partial Public Class frmMain
 
       Me.Cursor = Cursors.WaitCursor
 
-      ProgressBar.Visible = True
-      ProgressBar.Value = 0
-      ProgressBar.Maximum = DataGridView.Rows.Count
+      WorkerBar.Visible = True
+      WorkerBar.Value = 0
+      WorkerBar.Maximum = exifTags.Rows.Count
 
-      ProgressTextLabel.Text = ResourceStrings.GetString(1106035754)
-      ProgressTextLabel.Visible = True
-      ProgressTextLabel.Refresh()
+      lblImageLocation.Text = ResourceStrings.GetString(1106035754)
+      lblImageLocation.Visible = True
+      lblImageLocation.Refresh()
 
-      For Idx = 0 To DataGridView.Rows.Count - 1
+      For Idx = 0 To exifTags.Rows.Count - 1
 
         ' The best distance so far is reset for each photo, so a match never carries over to the
         ' next row.
         Dim threshdiffsecs As Long = Long.MaxValue
 
-        filename = CStr(DataGridView.Rows(Idx).Cells(ResourceStrings.GetString(1106048911)).Value)
+        filename = CStr(exifTags.Rows(Idx).Cells(ResourceStrings.GetString(1106048911)).Value)
 
         ' Readers are cached in ImageCollection by file name, so the tool runs at most once per
         ' file while it stays cached.
@@ -422,8 +422,8 @@ Partial Public Class frmMain
 
         ' LightBlue cells keep their colour. Other cells are reset to White, and only matched rows
         ' turn Pink.
-        If DataGridView.Rows(Idx).Cells(ResourceStrings.GetString(1106048928)).Style.BackColor <> Color.LightBlue Then
-          DataGridView.Rows(Idx).Cells(ResourceStrings.GetString(1106048928)).Style.BackColor = Color.White
+        If exifTags.Rows(Idx).Cells(ResourceStrings.GetString(1106048928)).Style.BackColor <> Color.LightBlue Then
+          exifTags.Rows(Idx).Cells(ResourceStrings.GetString(1106048928)).Style.BackColor = Color.White
         End If
 
         Dim datediff As TimeSpan
@@ -431,7 +431,7 @@ Partial Public Class frmMain
         ' This Do runs only once. It exists so that Exit Do can leave both the entry loop and the
         ' point loop in one step.
         Do
-          For Each Waypoint In TrackData.Entries
+          For Each Waypoint In _analyser.Entries
 
             foundmatch = False
             diffsecs = Int32.MaxValue
@@ -439,7 +439,7 @@ Partial Public Class frmMain
 
             For SegmentIdx = 0 To Waypoint.Offset - 1
 
-              datediff = Waypoint.Thumbnails(SegmentIdx).TimeStamp - DateTimeTaken
+              datediff = Waypoint.Thumbnails(SegmentIdx).qt - DateTimeTaken
 
               ' CInt rounds half to even, so 60.5 s counts as 60 and 61.5 s as 62.
               diffsecs = CInt(datediff.TotalSeconds)
@@ -457,9 +457,9 @@ Partial Public Class frmMain
                     If Math.Abs(diffsecs) < Math.Abs(threshdiffsecs) Then
 
                       threshdiffsecs = diffsecs
-                      GPSLat = Waypoint.Thumbnails(SegmentIdx).Latitude
-                      GPSLon = Waypoint.Thumbnails(SegmentIdx).Longitude
-                      GPSEle = Waypoint.Thumbnails(SegmentIdx).Elevation
+                      GPSLat = Waypoint.Thumbnails(SegmentIdx).qu
+                      GPSLon = Waypoint.Thumbnails(SegmentIdx).qv
+                      GPSEle = Waypoint.Thumbnails(SegmentIdx).qz
                       foundmatch = True
                       FoundIdx = diffsecs
 
@@ -477,7 +477,7 @@ Partial Public Class frmMain
         Loop
 
         If foundmatch Then
-          DataGridView.Rows(Idx).Cells(ResourceStrings.GetString(1106048928)).Style.BackColor = Color.Pink
+          exifTags.Rows(Idx).Cells(ResourceStrings.GetString(1106048928)).Style.BackColor = Color.Pink
 
           candidate._tags(7).Value = CoordinateConverter.FormatDegreesDms(GPSLat, False)
           ' A latitude of exactly 0 gets the same reference as a positive one. The same holds for
@@ -501,13 +501,13 @@ Partial Public Class frmMain
           candidate._isDirty = True
           candidate._useLegacyArgs = False
 
-          SaveMenuItem.Enabled = True
-          SaveButton.Enabled = True
+          m_HelpWelcomeDialog.Enabled = True
+          m_LaunchBrowser.Enabled = True
 
         End If
 
-        ProgressBar.Value += 1
-        ProgressBar.Refresh()
+        WorkerBar.Value += 1
+        WorkerBar.Refresh()
 
 
       Next
@@ -517,14 +517,14 @@ Partial Public Class frmMain
     End Try
 
 
-    ProgressBar.Visible = False
-    ProgressTextLabel.Visible = False
+    WorkerBar.Visible = False
+    lblImageLocation.Visible = False
 
     Me.Cursor = Cursors.Default
 
   End Sub
 
-  Private Sub OnOffsetClick(ByVal sender As Object, ByVal e As System.EventArgs)
+  Private Sub OnOffsetClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_ViewInfoPanel.Click, btnCopyToClipboard.Click
 
     Dim ReconView As TimerSettingsForm
 
@@ -548,7 +548,7 @@ Partial Public Class frmMain
 
   End Sub
 
-  Private Sub OnAddGroupClick(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnAddGroupClick(ByVal sender As Object, ByVal e As EventArgs) Handles m_ExportXML1.Click, btnOpenImage.Click
 
     Try
       Dim thmpnlsview As EntryDialog
@@ -557,13 +557,13 @@ Partial Public Class frmMain
 
       If IsReconcileAvailable() Then
 
-        If TrackData Is Nothing Then
-          Me.TrackData = New MainWindow(Nothing)
+        If _analyser Is Nothing Then
+          Me._analyser = New MainWindow(Nothing)
         End If
 
-        ' An empty TrackData is edited in place. Otherwise the dialog gets a new MainWindow.
-        If TrackData.Entries.Count = 0 Then
-          thmpnls = TrackData
+        ' An empty _analyser is edited in place. Otherwise the dialog gets a new MainWindow.
+        If _analyser.Entries.Count = 0 Then
+          thmpnls = _analyser
         Else
           thmpnls = New MainWindow(Nothing)
         End If
@@ -578,7 +578,8 @@ Partial Public Class frmMain
             .DefaultTitle = thmpnlsview.EntryName
             .PhotoCount = 0
             .PageIndex = .SelectedCount
-            .Entries.Add(thmpnls, thmpnls.SessionKey, Nothing, Nothing)
+            ' LoadTrackFile may have added the route already, so it reaches the track set once.
+            If Not _analyser.Entries.Contains(.SessionKey) Then _analyser.Entries.Add(thmpnls, thmpnls.SessionKey, Nothing, Nothing)
             .Recalculate(thmpnls)
             .SourcePath = String.Empty
             .TargetPath = String.Empty
@@ -587,17 +588,17 @@ Partial Public Class frmMain
 
           End With
 
-          ProgressBar.Value += 1
-          ProgressBar.Refresh()
+          WorkerBar.Value += 1
+          WorkerBar.Refresh()
 
-          TrackData.Recalculate(TrackData)
+          _analyser.Recalculate(_analyser)
 
           If AppState.IsTrialExpired Then
-            ShowTrialReminder()
+            ShowCamPosition()
           End If
 
-          MatchMenuItem.Enabled = True
-          MatchButton.Enabled = True
+          ExpandData.Enabled = True
+          btnQuickView.Enabled = True
 
         End If
 
@@ -605,8 +606,8 @@ Partial Public Class frmMain
     Catch ex As Exception
       RegistryHelper.ShowError(Me.Name, ex)
     Finally
-      ProgressBar.Visible = False
-      ProgressTextLabel.Visible = False
+      WorkerBar.Visible = False
+      lblImageLocation.Visible = False
       Me.Cursor = Cursors.Default
 
     End Try
@@ -615,18 +616,18 @@ Partial Public Class frmMain
   ''' <summary>
   ''' Leaving the box hands Enter back to the form. The command runs only while _isBusy is set.
   ''' </summary>
-  Private Sub OnEditLeave(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnEditLeave(ByVal sender As Object, ByVal e As EventArgs) Handles tbSaveFile.Leave
     If _isBusy Then
-      Me.ExecuteCommand(ResourceStrings.GetString(1106036042), New Object() {EditTextBox.Text})
+      Me.InvokeMapFunction(ResourceStrings.GetString(1106036042), New Object() {tbSaveFile.Text})
       AcceptButton = Nothing
     End If
   End Sub
 
   ''' <summary>
-  ''' While the box has focus, Enter triggers ApplyButton.
+  ''' While the box has focus, Enter triggers lblSaveFileName.
   ''' </summary>
-  Private Sub OnEditEnter(ByVal sender As Object, ByVal e As EventArgs)
-    AcceptButton = ApplyButton
+  Private Sub OnEditEnter(ByVal sender As Object, ByVal e As EventArgs) Handles tbSaveFile.Enter
+    AcceptButton = lblSaveFileName
   End Sub
 
   Private Function ExportZipArchive(ByVal fileName As String) As String
@@ -646,15 +647,15 @@ Partial Public Class frmMain
     Try
       Me.Cursor = Cursors.WaitCursor
 
-      ProgressBar.Visible = True
+      WorkerBar.Visible = True
       ' The maximum is rows + 5 and the bar starts at 1. With 10 rows the maximum is 15, the bar
       ' reads 11 after the rows, and 14 after a successful track write.
-      ProgressBar.Maximum = DataGridView.RowCount + 4 + 1
-      ProgressBar.Value = 1
+      WorkerBar.Maximum = exifTags.RowCount + 4 + 1
+      WorkerBar.Value = 1
 
-      ProgressTextLabel.Text = ResourceStrings.GetString(1106036089)
-      ProgressTextLabel.Visible = True
-      ProgressTextLabel.Refresh()
+      lblImageLocation.Text = ResourceStrings.GetString(1106036089)
+      lblImageLocation.Visible = True
+      lblImageLocation.Refresh()
 
       _tagList.Clear()
 
@@ -670,8 +671,8 @@ Partial Public Class frmMain
 
       zip = New ZipFile(fileName)
 
-      For row = 0 To DataGridView.RowCount - 1
-        tempFile = CStr(DataGridView.Rows(row).Cells(ResourceStrings.GetString(1106048911)).Value)
+      For row = 0 To exifTags.RowCount - 1
+        tempFile = CStr(exifTags.Rows(row).Cells(ResourceStrings.GetString(1106048911)).Value)
 
         If Not ImageCollection.Contains(tempFile) Then
           reader = New ExifReader
@@ -703,7 +704,7 @@ Partial Public Class frmMain
 
           ' The temp name comes from the row's cell value, so rows with the same value write to
           ' the same temp file.
-          tempFile = My.Computer.FileSystem.SpecialDirectories.Temp & ResourceStrings.GetString(1106047182) & DataGridView.Rows(row).Cells(ResourceStrings.GetString(1106048928)).Value
+          tempFile = My.Computer.FileSystem.SpecialDirectories.Temp & ResourceStrings.GetString(1106047182) & exifTags.Rows(row).Cells(ResourceStrings.GetString(1106048928)).Value
           thumb.Save(tempFile, ImageFormat.Jpeg)
           zip.AddFile(tempFile, ResourceStrings.GetString(1106036022))
           ' Temp files are deleted only after zip.Save, because entries are read from them when
@@ -714,12 +715,12 @@ Partial Public Class frmMain
           thumb.Dispose()
         End If
 
-        ProgressBar.Value += 1
-        ProgressBar.Refresh()
+        WorkerBar.Value += 1
+        WorkerBar.Refresh()
         Application.DoEvents()
       Next
 
-      logo = AppStrings.GetLogoImage()
+      logo = My.Resources.norvivio_logo
       tempFile = My.Computer.FileSystem.SpecialDirectories.Temp & ResourceStrings.GetString(1106036026)
       logo.Save(tempFile, ImageFormat.Png)
       zip.AddFile(tempFile, ResourceStrings.GetString(1106036434))
@@ -733,11 +734,11 @@ Partial Public Class frmMain
       ' whether or not an exception occurred.
       _archiveState = ArchiveState.Exporting
 
-      leg = New TrackFormatHelpers.TrackLeg(tempFile, trackFormat, TrackData, TrackFormatHelpers.LegKind.Kml, False)
+      leg = New TrackFormatHelpers.TrackLeg(tempFile, trackFormat, _analyser, TrackFormatHelpers.LegKind.Kml, False)
 
       If leg.WriteFile(Me) Then
-        ProgressBar.Value = ProgressBar.Maximum - 1
-        ProgressBar.Refresh()
+        WorkerBar.Value = WorkerBar.Maximum - 1
+        WorkerBar.Refresh()
       End If
 
       ' The track file is added even when WriteFile returns False.
@@ -759,21 +760,85 @@ Partial Public Class frmMain
 
     _archiveState = ArchiveState.Idle
 
-    ProgressBar.Visible = False
-    ProgressTextLabel.Visible = False
+    WorkerBar.Visible = False
+    lblImageLocation.Visible = False
     Me.Cursor = Cursors.Default
 
     Return fileName
   End Function
 
-  Private Sub OnBrowseExportClick(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnBrowseExportClick(ByVal sender As Object, ByVal e As EventArgs) Handles m_XmlSaveModified.Click
     If IsReconcileAvailable() Then
-      ExportSaveFileDialog.InitialDirectory = RegistryHelper.GetDocumentsFolder()
-      If ExportSaveFileDialog.ShowDialog() = DialogResult.OK Then
-        ExportZipArchive(ExportSaveFileDialog.FileName)
+      saveForm.InitialDirectory = RegistryHelper.GetDocumentsFolder()
+      If saveForm.ShowDialog() = DialogResult.OK Then
+        ExportZipArchive(saveForm.FileName)
       End If
     End If
   End Sub
+
+#End Region
+
+#Region "Picture List"
+
+  Private Sub OnOpenClick(ByVal sender As Object, ByVal e As EventArgs) Handles m_Open.Click, btn_WelcomeHideShow.Click, btnSavePicture.Click
+    If db_Welcome.ShowDialog(Me) = DialogResult.OK Then LoadDirectories(db_Welcome.FileNames)
+  End Sub
+
+  Private Sub OnCloseClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnClose.Click
+    Close()
+  End Sub
+
+  Private Sub OnRowClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles exifTags.CellClick
+    SelectRow(e.RowIndex)
+  End Sub
+
+  ''' <summary>
+  ''' Lists files as rows, the path in column 0 and the name in column 1; a folder lists its
+  ''' files whose extension passes isExtension.
+  ''' </summary>
+  Friend Sub LoadDirectories(ByVal paths() As String)
+    For Each path As String In paths
+      If IO.Directory.Exists(path) Then
+        For Each file As String In IO.Directory.GetFiles(path)
+          If isExtension(IO.Path.GetExtension(file).TrimStart("."c)) Then exifTags.Rows.Add(file, IO.Path.GetFileName(file))
+        Next
+      Else
+        exifTags.Rows.Add(path, IO.Path.GetFileName(path))
+      End If
+    Next
+  End Sub
+
+  ''' <summary>
+  ''' Selects the row and fades its preview in; -1 selects nothing.
+  ''' </summary>
+  Friend Sub SelectRow(ByVal index As Integer)
+    Dim path As String
+    Dim reader As ExifReader
+
+    exifTags.ClearSelection()
+    _selectedIndex = index
+    If index < 0 Or index >= exifTags.RowCount Then Exit Sub
+
+    exifTags.Rows(index).Selected = True
+    path = CStr(exifTags.Rows(index).Cells(ResourceStrings.GetString(1106048911)).Value)
+    If ImageCollection.Contains(path) Then reader = CType(ImageCollection.Item(path), ExifReader) Else reader = New ExifReader
+    reader.LoadPreview(path, Me)
+    If _originalImage IsNot Nothing Then autoResizeTimer.Enabled = True
+  End Sub
+
+  Friend Sub SaveAllPictures() Handles m_HelpWelcomeDialog.Click, m_LaunchBrowser.Click
+    Try
+      For Each reader As ExifReader In ImageCollection
+        If reader._isDirty Then reader.WriteExifTags()
+      Next
+    Catch ex As Exception
+      RegistryHelper.ShowError(Me.Name, ex)
+    End Try
+  End Sub
+
+  Friend Function IsReconcileAvailable() As Boolean
+    Return exifTags.RowCount > 0
+  End Function
 
 #End Region
 

@@ -9,64 +9,64 @@ Partial Public Class frmMain
     ''' WithEvents lets Handles clauses bind to these controls. Replacing a control instance in code
     ''' moves its handlers to the new instance.
     ''' </summary>
-    Friend WithEvents _dataLabel As System.Windows.Forms.Label
-    Friend WithEvents _openButton As System.Windows.Forms.Button
-    Friend WithEvents _exitButton As System.Windows.Forms.Button
-    Friend WithEvents _openFileDialog As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents _menuStrip As System.Windows.Forms.MenuStrip
-    Friend WithEvents _fileMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _fileOpenItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _fileSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents _settingsMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _fileExitItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _pictureGrid As System.Windows.Forms.DataGridView
-    Friend WithEvents _globeBrowser As System.Windows.Forms.WebBrowser
-    Friend WithEvents _worldPictureBox As System.Windows.Forms.PictureBox
-    Friend WithEvents _zoomTrackBar As System.Windows.Forms.TrackBar
-    Friend WithEvents _zoomLabel As System.Windows.Forms.Label
-    Friend WithEvents _worldVScrollBar As System.Windows.Forms.VScrollBar
-    Friend WithEvents _worldHScrollBar As System.Windows.Forms.HScrollBar
-    Friend WithEvents _splitContainer As System.Windows.Forms.SplitContainer
-    Friend WithEvents _viewMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _viewOptionsItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _viewStatusItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _viewGridItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _viewOverviewItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _viewScaleItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _viewAtmosphereItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _viewMouseItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _viewNavigationItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _viewLayersItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _viewTerrainItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _viewBordersItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _viewRoadsItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _viewBuildingsItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _viewShowPathItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _helpMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _pathColumn As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents _fileNameColumn As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents _pictureContextMenu As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents _removePictureItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _settingsOptionsItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _fileSlideShowItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _stopSlideShowButton As System.Windows.Forms.Button
-    Friend WithEvents _slideShowTimer As System.Windows.Forms.Timer
-    Friend WithEvents _helpAboutItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _registrationTimer As System.Windows.Forms.Timer
-    Friend WithEvents _helpContentItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _helpProvider As System.Windows.Forms.HelpProvider
-    Friend WithEvents _previewBox As System.Windows.Forms.PictureBox
-    Friend WithEvents _displayFrameTimer As System.Windows.Forms.Timer
-    Friend WithEvents _enableTaggingButton As System.Windows.Forms.Button
-    Friend WithEvents _helpManualTagItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _saveSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents _importGbfItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _importGpxItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _searchTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _fileExportItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _exportGeFileItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _exportGeViewItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _exportGeServerItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblInfo As System.Windows.Forms.Label
+    Friend WithEvents btn_WelcomeHideShow As System.Windows.Forms.Button
+    Friend WithEvents btnClose As System.Windows.Forms.Button
+    Friend WithEvents db_Welcome As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents MainMenu As System.Windows.Forms.MenuStrip
+    Friend WithEvents m_a As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_Open As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents m_ViewDisplay As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_FullScreen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents exifTags As System.Windows.Forms.DataGridView
+    Friend WithEvents webInfo As System.Windows.Forms.WebBrowser
+    Friend WithEvents HT_Image As System.Windows.Forms.PictureBox
+    Friend WithEvents autoZoomBar As System.Windows.Forms.TrackBar
+    Friend WithEvents lblDefaultImage As System.Windows.Forms.Label
+    Friend WithEvents VScrollBar2 As System.Windows.Forms.VScrollBar
+    Friend WithEvents hScroll As System.Windows.Forms.HScrollBar
+    Friend WithEvents ViewSplitContainer_ As System.Windows.Forms.SplitContainer
+    Friend WithEvents m_ExifCategory As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_ExifCameraGPS As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_camera As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_ExifGPS As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_ExifImageTIFF As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_ExifInteroperability As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_ExifSubIFD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_ExifMetadata As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_ExifMakerNote As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_ExifSections As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_DefaultExpanded As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_ViewWordWrap As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_ScripAutoUpdate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_ClearList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_ViewNormal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AjutorajoutorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewColumn_ As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents NewColumn2_ As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents cm_EXIFdata As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmItemCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_Options As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExpandData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnFullscreen As System.Windows.Forms.Button
+    Friend WithEvents showHatTimer As System.Windows.Forms.Timer
+    Friend WithEvents m_HelpAbout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents animationTimer As System.Windows.Forms.Timer
+    Friend WithEvents m_HelpHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents hpGTrek As System.Windows.Forms.HelpProvider
+    Friend WithEvents PictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents autoResizeTimer As System.Windows.Forms.Timer
+    Friend WithEvents btnGallery As System.Windows.Forms.Button
+    Friend WithEvents m_HelpForum As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents m_ExportXML1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_SaveForm As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbSaveFile As System.Windows.Forms.TextBox
+    Friend WithEvents m_ExportXML As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_XmlSaveModified As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_PlainCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_XmlCopySelected As System.Windows.Forms.ToolStripMenuItem
 
 #Region "Variables and Properties"
 
@@ -137,12 +137,9 @@ Partial Public Class frmMain
     Private _fadeLevel As Single = 0.5F
     Private _fadeStep As Single = 0.05F
     Private _tagList As New Collection
+    Private _overlayColor As Color
 
 #End Region
-
-    Private Declare Function AlphaBlend Lib "Msimg32.dll" (ByRef hdcDest As IntPtr, ByVal xDest As Integer, ByVal yDest As Integer, ByVal widthDest As Integer, ByVal heightDest As Integer, ByRef hdcSrc As IntPtr, ByVal xSrc As Integer, ByVal ySrc As Integer, ByVal widthSrc As Integer, ByVal heightSrc As Integer, ByRef blend As BlendFunction) As Boolean
-
-    Private Declare Sub RtlMoveMemory Lib "kernel32.dll" (ByVal destination As Integer, ByVal source As BlendFunction, ByVal length As Long)
 
     ''' <summary>
     ''' Field initializers such as the temp paths and the analyser run before this body, so they
