@@ -6,9 +6,9 @@ Public Class EntryDialog
     Friend EntryName As String = String.Empty
     Private mTrack As MainWindow
 
-    Private txtFile As New TextBox With {.Location = New Point(12, 12), .Width = 300}
+    Friend txtFile As New TextBox With {.Location = New Point(12, 12), .Width = 300}
     Private WithEvents cmdBrowse As New Button With {.Text = "...", .Location = New Point(318, 10), .Width = 30}
-    Private WithEvents cmdOK As New Button With {.Text = "OK", .Location = New Point(12, 44)}
+    Friend WithEvents cmdOK As New Button With {.Text = "OK", .Location = New Point(12, 44)}
     Private cmdCancel As New Button With {.Text = "Cancel", .Location = New Point(273, 44), .DialogResult = DialogResult.Cancel}
     Private dlgOpen As New OpenFileDialog
 

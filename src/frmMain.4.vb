@@ -800,12 +800,25 @@ Partial Public Class frmMain
     For Each path As String In paths
       If IO.Directory.Exists(path) Then
         For Each file As String In IO.Directory.GetFiles(path)
-          If isExtension(IO.Path.GetExtension(file).TrimStart("."c)) Then exifTags.Rows.Add(file, IO.Path.GetFileName(file))
+          If isExtension(IO.Path.GetExtension(file).TrimStart("."c)) Then AddPicture(file)
         Next
       Else
-        exifTags.Rows.Add(path, IO.Path.GetFileName(path))
+        AddPicture(path)
       End If
     Next
+  End Sub
+
+  ''' <summary>
+  ''' Reads the picture's EXIF data into the reader cache and lists it once.
+  ''' </summary>
+  Private Sub AddPicture(ByVal path As String)
+    Dim reader As ExifReader
+
+    If ImageCollection.Contains(path) Then Exit Sub
+    reader = New ExifReader
+    reader.RunExifTool(path, Me)
+    ImageCollection.Add(reader, path)
+    exifTags.Rows.Add(path, IO.Path.GetFileName(path))
   End Sub
 
   ''' <summary>
@@ -813,7 +826,6 @@ Partial Public Class frmMain
   ''' </summary>
   Friend Sub SelectRow(ByVal index As Integer)
     Dim path As String
-    Dim reader As ExifReader
 
     exifTags.ClearSelection()
     _selectedIndex = index
@@ -821,8 +833,7 @@ Partial Public Class frmMain
 
     exifTags.Rows(index).Selected = True
     path = CStr(exifTags.Rows(index).Cells(ResourceStrings.GetString(1106048911)).Value)
-    If ImageCollection.Contains(path) Then reader = CType(ImageCollection.Item(path), ExifReader) Else reader = New ExifReader
-    reader.LoadPreview(path, Me)
+    CType(ImageCollection.Item(path), ExifReader).LoadPreview(path, Me)
     If _originalImage IsNot Nothing Then autoResizeTimer.Enabled = True
   End Sub
 

@@ -6,11 +6,11 @@ Public Class frmOptions
     ' Stays True unless OK closes the dialog.
     Friend Cancelled As Boolean = True
 
-    Private nudFrameRate As New NumericUpDown With {.Location = New Point(150, 12), .Width = 60, .Minimum = 1, .Maximum = 100}
+    Friend nudFrameRate As New NumericUpDown With {.Location = New Point(150, 12), .Width = 60, .Minimum = 1, .Maximum = 100}
     Private chkSlideShow As New CheckBox With {.Text = "Slide show running", .Location = New Point(12, 44), .AutoSize = True}
-    Private chkReady As New CheckBox With {.Text = "Fade in the preview", .Location = New Point(12, 70), .AutoSize = True}
-    Private WithEvents cmdOK As New Button With {.Text = "OK", .Location = New Point(12, 104), .DialogResult = DialogResult.OK}
-    Private cmdCancel As New Button With {.Text = "Cancel", .Location = New Point(135, 104), .DialogResult = DialogResult.Cancel}
+    Friend chkReady As New CheckBox With {.Text = "Fade in the preview", .Location = New Point(12, 70), .AutoSize = True}
+    Friend WithEvents cmdOK As New Button With {.Text = "OK", .Location = New Point(12, 104), .DialogResult = DialogResult.OK}
+    Friend cmdCancel As New Button With {.Text = "Cancel", .Location = New Point(135, 104), .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
         Controls.AddRange(New Control() {New Label With {.Text = "Frames per second", .Location = New Point(12, 14), .AutoSize = True}, nudFrameRate, chkSlideShow, chkReady, cmdOK, cmdCancel})

@@ -9,7 +9,7 @@ Public Class StartTests
                    Assert.Equal(2, form.exifTags.Columns.Count)
                    ' The connectivity probe cannot resolve its hidden host here: its error is shown.
                    Assert.True(Ui.WaitFor(Function() Ui.Messages.Count > 0))
-                   form.Close()
+                   Ui.Finish(form)
                End Sub)
     End Sub
 End Class

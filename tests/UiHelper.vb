@@ -34,6 +34,9 @@ Friend Module Ui
         End If
         Dim failure As Exception = Nothing
         host.Invoke(New MethodInvoker(Sub()
+                                          For Each left As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot host).ToArray()
+                                              left.Dispose()
+                                          Next
                                           Messages.Clear() : answers.Clear() : Reply = DialogResult.OK
                                           Try
                                               body()
@@ -41,6 +44,7 @@ Friend Module Ui
                                               failure = ex
                                           End Try
                                       End Sub))
+        If failure IsNot Nothing Then Console.Error.WriteLine("MESSAGES: " & String.Join(" | ", Messages))
         If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 
@@ -91,6 +95,12 @@ Friend Module Ui
     End Function
 
     ''' <summary>Pumps messages until the condition holds or the time runs out.</summary>
+    ' <summary>Closes the main form and lets it go, so the next start makes a new one.</summary>
+    Friend Sub Finish(ByVal form As Form)
+        form.Close()
+        If Not form.IsDisposed Then form.Dispose()
+    End Sub
+
     Friend Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal milliseconds As Integer = 10000) As Boolean
         Dim until = Date.Now.AddMilliseconds(milliseconds)
         While Not condition() AndAlso Date.Now < until
