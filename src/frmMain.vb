@@ -25,7 +25,7 @@ Partial Public Class frmMain
     Friend WithEvents autoZoomBar As System.Windows.Forms.TrackBar
     Friend WithEvents lblDefaultImage As System.Windows.Forms.Label
     Friend WithEvents VScrollBar2 As System.Windows.Forms.VScrollBar
-    Friend WithEvents hScroll As System.Windows.Forms.HScrollBar
+    Friend Shadows WithEvents hScroll As System.Windows.Forms.HScrollBar
     Friend WithEvents ViewSplitContainer_ As System.Windows.Forms.SplitContainer
     Friend WithEvents m_ExifCategory As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents m_ExifCameraGPS As System.Windows.Forms.ToolStripMenuItem

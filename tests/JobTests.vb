@@ -84,10 +84,7 @@ Public Class JobTests
     Public Sub MatchTagsThePictureWithTheRoutePointOfItsTime()
         Ui.Run(Sub()
                    Dim form = Ui.StartMainForm()
-                   Dim file = TestData.Picture("match.jpg")
-                   form.LoadDirectories({file})
-                   Dim reader = TestData.Reader(form, file)
-                   reader._tags(2).Value = "2024/06/06 12:00:00"
+                   Dim reader = TestData.TakenPicture(form, "match.jpg")
                    TestData.AddRoute(form, TestData.Track({Taken.AddSeconds(30)}))
                    form.ExpandData.PerformClick()
                    Assert.Equal(Color.Pink, form.exifTags.Rows(0).Cells(1).Style.BackColor)
@@ -140,10 +137,7 @@ Public Class JobTests
     Public Sub SaveWritesTheTaggedPictures()
         Ui.Run(Sub()
                    Dim form = Ui.StartMainForm()
-                   Dim file = TestData.Picture("save.jpg")
-                   form.LoadDirectories({file})
-                   Dim reader = TestData.Reader(form, file)
-                   reader._tags(2).Value = "2024/06/06 12:00:00"
+                   Dim reader = TestData.TakenPicture(form, "save.jpg")
                    TestData.AddRoute(form, TestData.Track({Taken}))
                    form.ExpandData.PerformClick()
                    Ui.Messages.Clear()

@@ -73,10 +73,7 @@ Public Class RuleTests
     Public Sub MatchTakesTheNearestPointInsideTheWindow(ByVal seconds() As Integer, ByVal cameraOffset As Integer, ByVal expected As Integer)
         Ui.Run(Sub()
                    Dim form = Ui.StartMainForm()
-                   Dim file = TestData.Picture("window.jpg")
-                   form.LoadDirectories({file})
-                   Dim reader = TestData.Reader(form, file)
-                   reader._tags(2).Value = "2024/06/06 12:00:00"
+                   Dim reader = TestData.TakenPicture(form, "window.jpg")
                    TestData.AddRoute(form, TestData.Track(seconds.Select(Function(s) Taken.AddSeconds(s)).ToArray()))
                    form.GetType().GetField("_timeOffsetSeconds", Ui.Hidden).SetValue(form, cameraOffset)
                    form.ExpandData.PerformClick()

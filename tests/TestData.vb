@@ -47,6 +47,15 @@ Friend Module TestData
         Return DirectCast(DirectCast(Ui.Field(form, "ImageCollection"), Collection)(path), ExifReader)
     End Function
 
+    ''' <summary>Lists a picture and gives its reader the date taken 2024-06-06 12:00:00.</summary>
+    Friend Function TakenPicture(ByVal form As frmMain, ByVal name As String) As ExifReader
+        Dim file = Picture(name)
+        form.LoadDirectories({file})
+        Dim taken = Reader(form, file)
+        taken._tags(2).Value = "2024/06/06 12:00:00"
+        Return taken
+    End Function
+
     Friend Function Control(Of T)(ByVal form As frmMain, ByVal name As String) As T
         Return DirectCast(Ui.Field(form, name), T)
     End Function
