@@ -20,6 +20,7 @@ Public Class frmHelp
 
     Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         ' Hides rather than closes, so this form instance can be shown again.
+        Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Hide()
     End Sub
 

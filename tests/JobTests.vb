@@ -196,6 +196,7 @@ Public Class JobTests
                                           End Sub)
                    form.m_HelpAbout.PerformClick()
                    Assert.Equal("v1.0.0.0", version)
+                   Assert.True(form.Enabled)
                    Ui.Finish(form)
                End Sub)
     End Sub
