@@ -28,7 +28,13 @@ Partial Public NotInheritable Class TimerSettingsForm
     End Sub
 
     Private Function OffsetSeconds() As Integer
-        Return CInt(((nudDays.Value * 24 + nudHours.Value) * 60 + nudMins.Value) * 60 + nudSecs.Value)
+        Return CInt(((Shown(nudDays) * 24 + Shown(nudHours)) * 60 + Shown(nudMins)) * 60 + Shown(nudSecs))
+    End Function
+
+    ' What the field shows, kept within its bounds: under Mono a typed number may stay in Text
+    ' and never reach Value.
+    Private Shared Function Shown(ByVal field As NumericUpDown) As Decimal
+        Return Math.Max(field.Minimum, Math.Min(field.Maximum, CDec(Val(field.Text))))
     End Function
 
     Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Timer1.Tick

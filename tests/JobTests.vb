@@ -101,8 +101,8 @@ Public Class JobTests
         Ui.Run(Sub()
                    Dim form = Ui.StartMainForm()
                    Ui.Answer(Of TimerSettingsForm)(Sub(dialog)
-                                                        dialog.nudHours.Value = -1
-                                                        dialog.nudMins.Value = -2
+                                                        dialog.nudHours.Text = "-1"
+                                                        dialog.nudMins.Text = "-2"
                                                         dialog.cmdOK.PerformClick()
                                                     End Sub)
                    TestData.Control(Of ToolStripMenuItem)(form, "m_ViewInfoPanel").PerformClick()
