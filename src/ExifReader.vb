@@ -87,7 +87,7 @@ Partial Friend NotInheritable Class ExifReader
     Friend Sub RunExifTool(ByVal imagePath As String, _
                     ByRef mainForm As EXIFviewer.frmMain)
         Dim exifTool As Process
-        Dim reader As StreamReader
+        Dim reader As TextReader
         Dim startInfo As ProcessStartInfo
         Dim output As New System.Text.StringBuilder
 
@@ -120,13 +120,15 @@ Partial Friend NotInheritable Class ExifReader
         exifTool = New Process
         exifTool.StartInfo = startInfo
         exifTool.Start()
+        ' The output is read while the tool runs, so a full pipe cannot stop it before it exits.
+        Dim pending As Threading.Tasks.Task(Of String) = exifTool.StandardOutput.ReadToEndAsync()
         While Not exifTool.HasExited
             Application.DoEvents()
         End While
 
         mainForm._zoomLevel = 0
 
-        reader = exifTool.StandardOutput
+        reader = New StringReader(pending.Result)
         ReadTagLine(reader)
         ReadTagLine(reader)
         ReadTagLine(reader)
@@ -149,7 +151,7 @@ Partial Friend NotInheritable Class ExifReader
 
     End Sub
 
-    Private Function ReadTagLine(ByRef reader As StreamReader) As String
+    Private Function ReadTagLine(ByRef reader As TextReader) As String
         Dim line As String
 
         line = reader.ReadLine()
@@ -316,6 +318,7 @@ Partial Friend NotInheritable Class ExifReader
                     0, 0, _
                     width, _
                     height)
+                canvas.Dispose()
 
             End If
 
@@ -523,9 +526,12 @@ Partial Friend NotInheritable Class ExifReader
             line = reader.ReadLine
             line = reader.ReadLine
             reader = exifTool.StandardError
+            Dim errorText As String = reader.ReadLine
             line = reader.ReadLine
             line = reader.ReadLine
-            line = reader.ReadLine
+            ' A tool that failed leaves the picture unsaved, and its first error line is reported.
+            exifTool.WaitForExit()
+            If exifTool.ExitCode <> 0 Then Throw New IOException(errorText)
 
             exifTool.Dispose()
             exifTool.Close()

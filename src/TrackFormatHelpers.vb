@@ -297,7 +297,7 @@ Partial Module TrackFormatHelpers
                     MessageBox.Show(ResourceStrings.kf(1106040075), ResourceStrings.kf(1106040532), MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Return False
                 End If
-                fs = New FileStream(last_trk_num_in_file, FileMode.Open)
+                fs = New FileStream(last_trk_num_in_file, FileMode.Open, FileAccess.Read)
                 br = New BinaryReader(fs)
                 ' Values below 20 are versioned files with a header. Anything else is read as a
                 ' headerless legacy device dump, and the stream is rewound, because these two
@@ -477,13 +477,14 @@ Partial Module TrackFormatHelpers
                             baseDate = CDate(ResourceStrings.kf(1106041024))
                             ' bp(0) packs the time as: bits 0-5 seconds, 6-11 minutes, 12-16
                             ' hours, 17-21 day, 22-25 month, 26-30 years after 2000. Day and month
-                            ' are 1-based, hence the -1 below.
+                            ' are 1-based, hence the -1 below. The days are added last, so that a
+                            ' day such as February 29 is not cut to the base year's month length.
                             baseDate = baseDate.AddSeconds(bp(0) And 63)                        ' sekundy 
                             baseDate = baseDate.AddMinutes((bp(0) >> 6) And 63)                 ' minuty 
                             baseDate = baseDate.AddHours((bp(0) >> 12) And 31)                  ' hodiny
-                            baseDate = baseDate.AddDays(((bp(0) >> 17) And 31) - 1)             ' dny 
                             baseDate = baseDate.AddMonths(((bp(0) >> 22) And 15) - 1)           ' mesice 
                             baseDate = baseDate.AddYears(((bp(0) >> 26) And 31) + 2000 - 1)     ' roky 
+                            baseDate = baseDate.AddDays(((bp(0) >> 17) And 31) - 1)             ' dny 
                             .qt = baseDate
                             .qu = DmsPackedToDegrees(bp(1))                                    ' Latitude 
                             .qv = DmsPackedToDegrees(bp(2))                                    ' Longitude 
@@ -776,7 +777,7 @@ Partial Module TrackFormatHelpers
     End Function
 
     ' Multiplicates a 3 dimensional vector with a scalar.
-    Private Function Scale(ByVal v1 As Vector3D, ByVal scalar As Single) As Vector3D
+    Private Function Scale(ByVal v1 As Vector3D, ByVal scalar As Double) As Vector3D
         Dim v2 As New Vector3D(v1.X * scalar, v1.Y * scalar, v1.Z * scalar)
         Return v2
     End Function
@@ -793,12 +794,13 @@ Partial Module TrackFormatHelpers
         ' A zero vector stays zero. Its dot product is then 0, and ArcLength returns a quarter
         ' circle, about 10018754 m.
         If length <= 0 Then Return U
-        Return Scale(v1, CSng(1 / length))
+        Return Scale(v1, 1 / length)
     End Function
 
     Private Function ArcLength(ByVal v1 As Vector3D, ByVal v2 As Vector3D) As Double
         Dim dotProd As Double = Dot(MakeUnit(v1), MakeUnit(v2))
-        Dim angle As Double = Math.Acos(dotProd)
+        ' Rounding can take the product of two unit vectors just past 1, where Acos has no value.
+        Dim angle As Double = Math.Acos(Math.Max(-1.0, Math.Min(1.0, dotProd)))
         ' The angle is in radians, so 0.001 rad gives 6378.1 m.
         Dim arcLen As Double = smEarthR * angle
         Return arcLen

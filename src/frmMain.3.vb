@@ -43,7 +43,7 @@ Partial Public Class frmMain
         Dim FullFilePath As String
         Dim FileRecord As ExifReader
 
-        ' Any exception ends this handler with no message. The form still closes unless Cancel was
+        ' Any exception ends this handler with its message. The form still closes unless Cancel was
         ' already set.
         Try
             ' The prompt appears at most once, for the first dirty file found. Yes saves all
@@ -107,7 +107,7 @@ Partial Public Class frmMain
             End If
 
         Catch ex As Exception
-
+            RegistryHelper.ShowError(Me.Name, ex)
         End Try
 
     End Sub
@@ -316,6 +316,7 @@ Partial Public Class frmMain
                 ' BeginInvoke queues a call on the UI thread with the same function name and
                 ' arguments.
                 Me.BeginInvoke(New ScriptInvoker(AddressOf InvokeMapFunction), New Object() {fnk, fnkParam})
+                Return
 
             End If
             ' Script calls are dropped until _isBusy is set, and geReady sets it. A call made

@@ -103,7 +103,10 @@ Partial Public Class frmMain
       attributes.SetColorMatrix(matrix)
       g.DrawImage(_originalImage, sourceRect, 0, 0, _originalImage.Width, _originalImage.Height, GraphicsUnit.Pixel, attributes)
 
+      ' The frame shown before is let go; the preview's original, which the box may show, is kept.
+      Dim shown As Image = PictureBox.Image
       PictureBox.Image = frame
+      If shown IsNot Nothing AndAlso shown IsNot _originalImage Then shown.Dispose()
 
       ' The level and step are reset for the next fade before the timer stops.
       If _fadeLevel >= 1 Then
@@ -115,6 +118,7 @@ Partial Public Class frmMain
       g.Dispose()
 
     Catch ex As Exception
+      If g IsNot Nothing Then g.Dispose()
       RegistryHelper.ShowError(Me.Name, ex)
     End Try
   End Sub
@@ -374,9 +378,10 @@ Partial Public Class frmMain
 
       For Idx = 0 To exifTags.Rows.Count - 1
 
-        ' The best distance so far is reset for each photo, so a match never carries over to the
-        ' next row.
+        ' The best distance so far and the match flag are reset for each photo, not for each
+        ' route, so a match never carries over to the next row and a later route keeps it.
         Dim threshdiffsecs As Long = Long.MaxValue
+        foundmatch = False
 
         filename = CStr(exifTags.Rows(Idx).Cells(ResourceStrings.GetString(1106048911)).Value)
 
@@ -407,9 +412,9 @@ Partial Public Class frmMain
         ' The year must lie strictly between 1990 and 3000. Otherwise the loop exits, and rows
         ' after this one are left unmatched.
         If CDbl(SplitDateTimeText(0)) > 1990 And CDbl(SplitDateTimeText(0)) < 3000 Then
-          ' The parts are reordered to "D/M/Y h:m:s". CDate parses with the current culture, so
-          ' the result follows its day and month order.
-          DateTimeTaken = CDate(String.Format("{0}/{1}/{2} {3}:{4}:{5}", SplitDateTimeText(2), SplitDateTimeText(1), SplitDateTimeText(0), SplitTimeText(0), SplitTimeText(1), SplitTimeText(2)))
+          ' The parts are reordered to "D/M/Y h:m:s" and parsed with the day-first culture
+          ' above, so the result does not depend on the current culture's day and month order.
+          DateTimeTaken = Date.Parse(String.Format("{0}/{1}/{2} {3}:{4}:{5}", SplitDateTimeText(2), SplitDateTimeText(1), SplitDateTimeText(0), SplitTimeText(0), SplitTimeText(1), SplitTimeText(2)), myFormatDateTime)
         Else
           MessageBox.Show("Unable to Read Candidate Date/Time. Please Check Camera Time", "Image Date/Time Problem.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
           Exit For
@@ -433,7 +438,6 @@ Partial Public Class frmMain
         Do
           For Each Waypoint In _analyser.Entries
 
-            foundmatch = False
             diffsecs = Int32.MaxValue
             FoundIdx = Int32.MaxValue
 
@@ -619,8 +623,8 @@ Partial Public Class frmMain
   Private Sub OnEditLeave(ByVal sender As Object, ByVal e As EventArgs) Handles tbSaveFile.Leave
     If _isBusy Then
       Me.InvokeMapFunction(ResourceStrings.GetString(1106036042), New Object() {tbSaveFile.Text})
-      AcceptButton = Nothing
     End If
+    AcceptButton = Nothing
   End Sub
 
   ''' <summary>
@@ -713,6 +717,7 @@ Partial Public Class frmMain
 
           source.Dispose()
           thumb.Dispose()
+          g.Dispose()
         End If
 
         WorkerBar.Value += 1
@@ -754,6 +759,7 @@ Partial Public Class frmMain
 
     Catch ex As Exception
       RegistryHelper.ShowError(Me.Name, ex)
+      If zip IsNot Nothing Then zip.Dispose()
       ' An empty return value tells the caller the export failed.
       fileName = String.Empty
     End Try

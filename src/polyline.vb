@@ -44,7 +44,7 @@ Friend Module LinearRegression
 
                 End While
 
-                count = upper - lower
+                count = upper - lower + 1
                 Dim x(), xSquared(), xy(), y() As Double
                 ReDim x(count), y(count), xy(count), xSquared(count)
                 Dim i As Integer

@@ -2,7 +2,7 @@ Imports System.Reflection
 
 ''' <summary>One test a job of the main window, started from its control.</summary>
 Public Class JobTests
-    Private Shared ReadOnly Taken As New Date(2024, 6, 6, 12, 0, 0)
+    Private Shared ReadOnly Taken As New Date(2024, 6, 13, 12, 0, 0)
 
     <Fact>
     Public Sub OpenPicturesListsTheChosenFile()
@@ -14,6 +14,27 @@ Public Class JobTests
                    Assert.Equal(1, form.exifTags.RowCount)
                    Assert.Equal(file, form.exifTags.Rows(0).Cells(0).Value)
                    Assert.Equal("open.jpg", form.exifTags.Rows(0).Cells(1).Value)
+                   Ui.Finish(form)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenReadsAToolAnswerLongerThanThePipeHolds()
+        ' This tool stands in for the launcher until the next reader writes the launcher again.
+        Dim tool = My.Computer.FileSystem.SpecialDirectories.Temp & ResourceStrings.kf(1106040870)
+        Ui.Run(Sub()
+                   Dim form = Ui.StartMainForm()
+                   Try
+                       ' 200000 bytes fill the pipe; a tool left blocked on it is ended after 10 seconds.
+                       IO.File.WriteAllText(tool, "#!/bin/sh" & vbLf & "timeout 10 sh -c ""head -c 200000 /dev/zero | tr '\0' x""" & vbLf)
+                       Process.Start("chmod", "+x """ & tool & """").WaitForExit()
+                       Dim watch = Stopwatch.StartNew()
+                       form.LoadDirectories({TestData.Picture("long.jpg")})
+                       Assert.InRange(watch.Elapsed.TotalSeconds, 0, 8)
+                       Assert.Equal(1, form.exifTags.RowCount)
+                   Finally
+                       IO.File.Delete(tool)
+                   End Try
                    Ui.Finish(form)
                End Sub)
     End Sub
@@ -86,6 +107,8 @@ Public Class JobTests
                    Dim form = Ui.StartMainForm()
                    Dim reader = TestData.TakenPicture(form, "match.jpg")
                    TestData.AddRoute(form, TestData.Track({Taken.AddSeconds(30)}))
+                   ' A later route with no point in the window keeps the first route's match.
+                   TestData.AddRoute(form, TestData.Track({Taken.AddHours(1)}))
                    form.ExpandData.PerformClick()
                    Assert.Equal(Color.Pink, form.exifTags.Rows(0).Cells(1).Style.BackColor)
                    Assert.Equal(CoordinateConverter.FormatDegreesDms(10, False), reader._tags(7).Value)
@@ -137,13 +160,17 @@ Public Class JobTests
     Public Sub SaveWritesTheTaggedPictures()
         Ui.Run(Sub()
                    Dim form = Ui.StartMainForm()
-                   Dim reader = TestData.TakenPicture(form, "save.jpg")
+                   ' The backup name and the coordinates are cut at hidden marks that the placeholders
+                   ' lack: given those marks, the tool runs, finds no file on the placeholder
+                   ' arguments, and the write reports that.
+                   Dim reader = TestData.TakenPicture(form, "save" & ResourceStrings.kf(1106043047) & "jpg")
                    TestData.AddRoute(form, TestData.Track({Taken}))
                    form.ExpandData.PerformClick()
+                   reader._tags(7).Value &= ResourceStrings.kf(1106035193)
+                   reader._tags(9).Value &= ResourceStrings.kf(1106035193)
                    Ui.Messages.Clear()
                    TestData.Control(Of ToolStripMenuItem)(form, "m_HelpWelcomeDialog").PerformClick()
-                   ' The backup name is cut at a hidden separator: with the placeholders the write reports its error.
-                   Assert.Contains(Ui.Messages, Function(m) m.StartsWith("There has been an error"))
+                   Assert.Contains(Ui.Messages, Function(m) m.StartsWith("There has been an error") AndAlso m.Contains("File not found"))
                    Assert.True(reader._isDirty)
                    Ui.Finish(form)
                End Sub)
@@ -171,7 +198,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub CloseEndsTheProgramWithoutAPromptOnThePlaceholderColumn()
+    Public Sub CloseShowsTheErrorOfThePlaceholderColumnAndEnds()
         Ui.Run(Sub()
                    Dim form = Ui.StartMainForm()
                    Dim file = TestData.Picture("close.jpg")
@@ -179,9 +206,10 @@ Public Class JobTests
                    TestData.Reader(form, file)._isDirty = True
                    Ui.Messages.Clear()
                    form.btnClose.PerformClick()
-                   ' The prompt reads the path under another hidden name, which no column has here.
+                   ' The prompt reads the path under another hidden name, which no column has here:
+                   ' the window tells that error, so the unsaved picture is not lost unseen, and closes.
                    Assert.True(form.IsDisposed)
-                   Assert.Empty(Ui.Messages)
+                   Assert.Contains(Ui.Messages, Function(m) m.StartsWith("There has been an error"))
                End Sub)
     End Sub
 

@@ -1,6 +1,6 @@
 ''' <summary>The rules that the jobs rest on.</summary>
 Public Class RuleTests
-    Private Shared ReadOnly Taken As New Date(2024, 6, 6, 12, 0, 0)
+    Private Shared ReadOnly Taken As New Date(2024, 6, 13, 12, 0, 0)
     Private Shared ReadOnly StatusName As String = ResourceStrings.GetString(1106044191)
 
     Private Shared Sub DeleteSettings(ParamArray names() As String)

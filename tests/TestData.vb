@@ -47,12 +47,13 @@ Friend Module TestData
         Return DirectCast(DirectCast(Ui.Field(form, "ImageCollection"), Collection)(path), ExifReader)
     End Function
 
-    ''' <summary>Lists a picture and gives its reader the date taken 2024-06-06 12:00:00.</summary>
+    ''' <summary>Lists a picture and gives its reader the date taken 2024-06-13 12:00:00: a day above 12,
+    ''' which a month-first culture would take for a month.</summary>
     Friend Function TakenPicture(ByVal form As frmMain, ByVal name As String) As ExifReader
         Dim file = Picture(name)
         form.LoadDirectories({file})
         Dim taken = Reader(form, file)
-        taken._tags(2).Value = "2024/06/06 12:00:00"
+        taken._tags(2).Value = "2024/06/13 12:00:00"
         Return taken
     End Function
 
