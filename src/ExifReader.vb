@@ -42,7 +42,7 @@ Partial Friend NotInheritable Class ExifReader
                 ResourceStrings.kf(1106040870)
             If My.Computer.FileSystem.FileExists(_exifToolPath) = False Then
                 Using fs As New IO.FileStream(_exifToolPath, IO.FileMode.Create)
-                    fs.Write(My.Resources.aeu, 0, My.Resources.aeu.Length)
+                    fs.Write(My.Resources.exiftool, 0, My.Resources.exiftool.Length)
                 End Using
                 ' The tool is a launcher script, which the system starts only with its run bit.
                 If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("chmod", "+x """ & _exifToolPath & """").WaitForExit()

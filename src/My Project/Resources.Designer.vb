@@ -58,9 +58,9 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property aeu() As Byte()
+        Friend ReadOnly Property exiftool() As Byte()
             Get
-                Return CType(ResourceManager.GetObject("aeu"), Byte())
+                Return CType(ResourceManager.GetObject("exiftool"), Byte())
             End Get
         End Property
 

@@ -2,7 +2,7 @@ Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
 Imports System.Globalization
 Imports System.Runtime.InteropServices
-Imports Ionic.Utils.Zip
+Imports Ionic.Zip
 
 Partial Public Class frmMain
   Inherits System.Windows.Forms.Form
