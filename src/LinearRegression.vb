@@ -16,8 +16,8 @@ Friend Module LinearRegression
 
         Try
 
-            result.sq = 0.0
-            result.sr = 0.0F
+            result.Slope = 0.0
+            result.Intercept = 0.0F
 
             Dim sumX As Double = 0
             Dim sumY As Double = 0
@@ -32,14 +32,14 @@ Friend Module LinearRegression
                         Exit Sub
                     End If
 
-                    If upper < .Thumbnails.Length - 3 Then
+                    If upper < .MatchPoints.Length - 3 Then
                         upper += 1
                     Else
                         Exit Sub
                     End If
 
                     ' calculate distance in metres between current points
-                    distance = (.Thumbnails(upper).rj - .Thumbnails(lower).rj) * _
+                    distance = (.MatchPoints(upper).Distance - .MatchPoints(lower).Distance) * _
                         1853.18
 
                 End While
@@ -49,9 +49,9 @@ Friend Module LinearRegression
                 ReDim x(count), y(count), xy(count), xSquared(count)
                 Dim i As Integer
                 For i = 0 To count - 1
-                    x(i) = (.Thumbnails(lower + i).rj - .Thumbnails(lower).rj) * _
+                    x(i) = (.MatchPoints(lower + i).Distance - .MatchPoints(lower).Distance) * _
                         1853.18
-                    y(i) = .Thumbnails(i + lower).qz
+                    y(i) = .MatchPoints(i + lower).Altitude
                     xy(i) = x(i) * y(i)
                     xSquared(i) = x(i) ^ 2
                     sumX += x(i)
@@ -67,11 +67,11 @@ Friend Module LinearRegression
                     (sumX2 - count * _
                     (sumX / count) ^ 2)
                 intercept = sumY / count - slope * (sumX / count)
-                result.sq = slope
-                result.sr = intercept
-                result.ss = count
-                result.st = lower
-                result.su = upper
+                result.Slope = slope
+                result.Intercept = intercept
+                result.Count = count
+                result.LowerIndex = lower
+                result.UpperIndex = upper
 
             End With
 

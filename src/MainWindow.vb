@@ -18,7 +18,7 @@ Partial Public NotInheritable Class MainWindow
     Friend Bearing As Double
     Friend Speed As Double
     Friend PanX As Double
-    Friend PanY As Double
+    Friend MaxLongitude As Double
     Friend OffsetX As Double
     Friend OffsetY As Double
     Friend ThumbWidth As Integer
@@ -98,11 +98,11 @@ Partial Public NotInheritable Class MainWindow
     Friend Caption As String = String.Empty
     Friend DefaultFolder As String = String.Empty
     Friend DefaultDpi As Integer
-    Friend Photos() As OutputState.TrackPoint
-    Friend SelectedCount As Integer
-    Friend FilterMode As Short = 0
-    Friend Offset As Integer
-    Friend Thumbnails() As OutputState.TrackPoint
+    Friend Points() As OutputState.TrackPoint
+    Friend PointCount As Integer
+    Friend TimeZoneMinutes As Short = 0
+    Friend MatchCount As Integer
+    Friend MatchPoints() As OutputState.TrackPoint
     Friend ActiveIndex As Integer = -1
     Friend CenterPoint As New MapTypes.MapPoint(0, 0)
     Friend IsReady As Boolean = True
@@ -155,22 +155,21 @@ Partial Public NotInheritable Class MainWindow
     End Sub
 
     ''' <summary>
-    ''' Derives from the loaded points (Photos, SelectedCount) what the readers use: the points to
-    ''' match (Thumbnails, Offset), the latitude bounds (Bearing, Speed) and the longitude bounds
-    ''' (PanX, PanY).
+    ''' Derives from the loaded points (Points, PointCount) what the readers use: the points to
+    ''' match (MatchPoints, MatchCount) and the latitude and longitude bounds.
     ''' </summary>
     Friend Sub Recalculate(ByVal track As MainWindow)
         With track
-            .Thumbnails = .Photos
-            .Offset = .SelectedCount
-            If .Offset = 0 Then Exit Sub
-            .Bearing = .Photos(0).qu : .Speed = .Photos(0).qu
-            .PanX = .Photos(0).qv : .PanY = .Photos(0).qv
-            For i As Integer = 1 To .Offset - 1
-                .Bearing = Math.Min(.Bearing, .Photos(i).qu)
-                .Speed = Math.Max(.Speed, .Photos(i).qu)
-                .PanX = Math.Min(.PanX, .Photos(i).qv)
-                .PanY = Math.Max(.PanY, .Photos(i).qv)
+            .MatchPoints = .Points
+            .MatchCount = .PointCount
+            If .MatchCount = 0 Then Exit Sub
+            .MinLatitude = .Points(0).Latitude : .MaxLatitude = .Points(0).Latitude
+            .MinLongitude = .Points(0).Longitude : .MaxLongitude = .Points(0).Longitude
+            For i As Integer = 1 To .MatchCount - 1
+                .MinLatitude = Math.Min(.MinLatitude, .Points(i).Latitude)
+                .MaxLatitude = Math.Max(.MaxLatitude, .Points(i).Latitude)
+                .MinLongitude = Math.Min(.MinLongitude, .Points(i).Longitude)
+                .MaxLongitude = Math.Max(.MaxLongitude, .Points(i).Longitude)
             Next
         End With
     End Sub

@@ -44,11 +44,11 @@ Friend Structure BlendFunction
 End Structure
 
 Friend Structure RegressionResult
-    Friend sq As Double     ' slope
-    Friend sr As Single     ' intercept
-    Friend ss As Integer    ' count
-    Friend st As Integer    ' lower index
-    Friend su As Integer    ' upper index
+    Friend Slope As Double
+    Friend Intercept As Single
+    Friend Count As Integer
+    Friend LowerIndex As Integer
+    Friend UpperIndex As Integer
 End Structure
 
 Friend Delegate Sub CloseAction()

@@ -2,29 +2,29 @@ Friend Module OutputState
 
     ''' <summary>One point of a track, as LoadTrackFile and SaveTrackFile read and write it.</summary>
     Friend Structure TrackPoint
-        Friend qt As Date           ' time
-        Friend qu As Double         ' latitude
-        Friend qv As Double         ' longitude
-        Friend qw As Short          ' speed
-        Friend qx As Short          ' hemisphere flag
-        Friend qy As Short          ' flags
-        Friend qz As Single         ' altitude
-        Friend ra As Single         ' depth
-        Friend rb As Integer        ' temperature
+        Friend Time As Date
+        Friend Latitude As Double
+        Friend Longitude As Double
+        Friend Speed As Short
+        Friend Hemisphere As Short
+        Friend Flags As Short
+        Friend Altitude As Single
+        Friend Depth As Single
+        Friend Temperature As Integer
         Friend rc As Short
-        Friend rd As String         ' video
-        Friend re As String         ' audio
-        Friend rf As Short          ' type
-        Friend rg As Color          ' colour
-        Friend rh As Short          ' extfile mask
+        Friend Video As String
+        Friend Audio As String
+        Friend PointType As Short
+        Friend Color As Color
+        Friend ExtFileMask As Short
         Friend ri As Double
-        Friend rj As Double         ' distance along the track
+        Friend Distance As Double   ' along the track
         Friend rk As Double
         Friend rl As Double
         Friend rm As Double
     End Structure
 
-    Friend kr As String = String.Empty      ' log text
-    Friend ks As Byte() = New Byte() {}     ' telegram buffer
+    Friend LogText As String = String.Empty
+    Friend TelegramBuffer As Byte() = New Byte() {}
 
 End Module

@@ -45,23 +45,23 @@ Partial Module TrackFormatHelpers
     End Function
 
     Friend Sub AppendToLog(ByVal txt As String)
-        OutputState.kr = OutputState.kr & txt & ResourceStrings.kf(1106043313)
+        OutputState.LogText = OutputState.LogText & txt & ResourceStrings.kf(1106043313)
     End Sub
 
     Friend Sub CopyToBuffer(ByVal buf() As Byte)
         Dim bFEnc As Encoding = Encoding.UTF8                          ' Used Encoding
         Dim s As String = bFEnc.GetString(buf)                    ' make string from byte buffer
         ' wait until the previous telegram is taken
-        While OutputState.ks.Length > 3
+        While OutputState.TelegramBuffer.Length > 3
             Application.DoEvents()
         End While
 
         ' ReDim (n) gives n+1 elements, so one zero byte follows the copied data.
-        ReDim OutputState.ks(buf.Length)                               ' resize trek buffer and add telegram
+        ReDim OutputState.TelegramBuffer(buf.Length)                               ' resize trek buffer and add telegram
         ' Int16 limits buf to 32767 bytes. A longer buffer overflows the counter.
         Dim i As Int16
         For i = 0 To buf.Length - 1
-            OutputState.ks(i) = buf(i)
+            OutputState.TelegramBuffer(i) = buf(i)
         Next i
     End Sub
 
@@ -230,21 +230,21 @@ Partial Module TrackFormatHelpers
     ''' <summary>Clear track point structure </summary>
     ''' <param name="dPnt">track point structure</param>
     Friend Sub ResetPointRecord(ByRef dPnt As OutputState.TrackPoint)
-        dPnt.qt = DateTime.MinValue
-        dPnt.qu = 0
-        dPnt.qv = 0
-        dPnt.qw = 0
-        dPnt.qx = 0
-        dPnt.qy = 0
-        dPnt.qz = 0
-        dPnt.ra = 0
-        dPnt.rb = 0
+        dPnt.Time = DateTime.MinValue
+        dPnt.Latitude = 0
+        dPnt.Longitude = 0
+        dPnt.Speed = 0
+        dPnt.Hemisphere = 0
+        dPnt.Flags = 0
+        dPnt.Altitude = 0
+        dPnt.Depth = 0
+        dPnt.Temperature = 0
         dPnt.rc = 0
-        dPnt.rd = String.Empty
-        dPnt.re = String.Empty
-        dPnt.rf = 0
-        dPnt.rg = Color.Black
-        dPnt.rh = 0
+        dPnt.Video = String.Empty
+        dPnt.Audio = String.Empty
+        dPnt.PointType = 0
+        dPnt.Color = Color.Black
+        dPnt.ExtFileMask = 0
         dPnt.ri = 0
         dPnt.rk = 0
         dPnt.rl = 0
@@ -260,7 +260,7 @@ Partial Module TrackFormatHelpers
         LogH.LastModified = Now
         LogH.Caption = String.Empty
         LogH.ZoomLevel = 0
-        LogH.FilterMode = 0
+        LogH.TimeZoneMinutes = 0
         LogH.Latitude = 0
         LogH.Longitude = 0
         LogH.Altitude = 0
@@ -269,21 +269,21 @@ Partial Module TrackFormatHelpers
     End Sub
 
     Friend Function ApplyTimeZoneOffset(ByVal actTime As DateTime, ByRef LogHdr As MainWindow) As DateTime
-        ' FilterMode is in minutes: 120 moves the time 2 hours later, and negative values move it
+        ' TimeZoneMinutes is in minutes: 120 moves the time 2 hours later, and negative values move it
         ' earlier.
-        Return actTime.AddMinutes(LogHdr.FilterMode)
+        Return actTime.AddMinutes(LogHdr.TimeZoneMinutes)
     End Function
 
     ''' <summary>Read track log file into the log header</summary>
-    Friend Function LoadTrackFile(ByRef last_trk_num_in_file As String, ByRef LogH As MainWindow) As Boolean
-        Dim last_trk_num_in_tab As Integer
+    Friend Function LoadTrackFile(ByRef fileName As String, ByRef LogH As MainWindow) As Boolean
+        Dim pointCount As Integer
         Dim logCount As Integer
         Dim offs As Long
         Dim fs As FileStream = Nothing
         Dim br As BinaryReader = Nothing
 
         LoadTrackFile = False
-        If last_trk_num_in_file <> String.Empty Then
+        If fileName <> String.Empty Then
             Try
                 Dim minTime As Double
                 Dim u4 As Integer
@@ -293,11 +293,11 @@ Partial Module TrackFormatHelpers
                 Dim logNr As Integer
                 Dim RecHdr As MainWindow
                 Dim baseDate As DateTime
-                If Not My.Computer.FileSystem.FileExists(last_trk_num_in_file) Then
+                If Not My.Computer.FileSystem.FileExists(fileName) Then
                     MessageBox.Show(ResourceStrings.kf(1106040075), ResourceStrings.kf(1106040532), MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Return False
                 End If
-                fs = New FileStream(last_trk_num_in_file, FileMode.Open, FileAccess.Read)
+                fs = New FileStream(fileName, FileMode.Open, FileAccess.Read)
                 br = New BinaryReader(fs)
                 ' Values below 20 are versioned files with a header. Anything else is read as a
                 ' headerless legacy device dump, and the stream is rewound, because these two
@@ -305,7 +305,7 @@ Partial Module TrackFormatHelpers
                 s = br.ReadUInt16()                                       ' File version
                 If s < 20 Then
                     If s > smLogVersion Then
-                        MessageBox.Show(ResourceStrings.kf(1106040538) + last_trk_num_in_file + ResourceStrings.kf(1106040571), ResourceStrings.kf(1106040356), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        MessageBox.Show(ResourceStrings.kf(1106040538) + fileName + ResourceStrings.kf(1106040571), ResourceStrings.kf(1106040356), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         Return False
                     End If
                     ' Read Log Header
@@ -313,7 +313,7 @@ Partial Module TrackFormatHelpers
                     ' Before version 9 the point count and these two values sit in the header.
                     ' From version 9 they move into each log block.
                     If s < 9 Then
-                        last_trk_num_in_tab = br.ReadInt32()
+                        pointCount = br.ReadInt32()
                         LogH.PhotoCount = br.ReadInt32()
                         LogH.PageIndex = br.ReadInt32()
                     End If
@@ -337,14 +337,14 @@ Partial Module TrackFormatHelpers
                         LogH.ZoomLevel = 0
                     End If
                     If s >= 11 Then      ' New Log definition
-                        LogH.FilterMode = br.ReadInt16()
+                        LogH.TimeZoneMinutes = br.ReadInt16()
                     Else        ' Old Log definition
                         If s > 7 Then
-                            ' Versions 8-10 store hours, and FilterMode holds minutes, so 2
+                            ' Versions 8-10 store hours, and TimeZoneMinutes holds minutes, so 2
                             ' becomes 120.
-                            LogH.FilterMode = CShort(br.ReadInt16() * 60)             ' time zone in the file is stored in hours
+                            LogH.TimeZoneMinutes = CShort(br.ReadInt16() * 60)             ' time zone in the file is stored in hours
                         Else
-                            LogH.FilterMode = 0
+                            LogH.TimeZoneMinutes = 0
                         End If
                     End If
 
@@ -399,7 +399,7 @@ Partial Module TrackFormatHelpers
                             RecHdr.DefaultTitle = ResourceStrings.kf(1106040617)
                         End If
                         If s >= 9 Then
-                            last_trk_num_in_tab = br.ReadInt32()
+                            pointCount = br.ReadInt32()
                             RecHdr.PhotoCount = br.ReadInt32()
                             RecHdr.PageIndex = br.ReadInt32()
                             gpsch = br.ReadString()
@@ -409,45 +409,45 @@ Partial Module TrackFormatHelpers
                             End If
                         End If
                         ' every point record takes at least 44 bytes of the remaining file
-                        If last_trk_num_in_tab < 0 OrElse CLng(last_trk_num_in_tab) * 44 > fs.Length - fs.Position Then
+                        If pointCount < 0 OrElse CLng(pointCount) * 44 > fs.Length - fs.Position Then
                             Throw New EndOfStreamException()
                         End If
                         ' ReDim (n) gives n+1 elements, and only 0 to n-1 are filled.
-                        ReDim RecHdr.Photos(last_trk_num_in_tab)
-                        For i = 0 To last_trk_num_in_tab - 1
-                            With RecHdr.Photos(i)
+                        ReDim RecHdr.Points(pointCount)
+                        For i = 0 To pointCount - 1
+                            With RecHdr.Points(i)
                                 offs = br.ReadInt64()
-                                .qt = DateTime.FromBinary(offs)
-                                .qu = br.ReadDouble()
-                                .qv = br.ReadDouble()
-                                .qw = br.ReadInt16()
-                                .qx = br.ReadInt16()
-                                .qy = br.ReadInt16()
-                                .qz = br.ReadSingle()
-                                .ra = br.ReadSingle()
-                                .rb = br.ReadInt32()
+                                .Time = DateTime.FromBinary(offs)
+                                .Latitude = br.ReadDouble()
+                                .Longitude = br.ReadDouble()
+                                .Speed = br.ReadInt16()
+                                .Hemisphere = br.ReadInt16()
+                                .Flags = br.ReadInt16()
+                                .Altitude = br.ReadSingle()
+                                .Depth = br.ReadSingle()
+                                .Temperature = br.ReadInt32()
                                 .rc = br.ReadInt16()
                                 If s >= 5 Then
-                                    .rd = br.ReadString()                            ' video
+                                    .Video = br.ReadString()                            ' video
                                 Else
-                                    .rd = String.Empty
+                                    .Video = String.Empty
                                 End If
                                 If s >= 6 Then
-                                    .re = br.ReadString()                            ' audio
-                                    .rf = br.ReadInt16()
-                                    .rg = Color.FromArgb(br.ReadInt32())
-                                    .rh = br.ReadInt16()
+                                    .Audio = br.ReadString()                            ' audio
+                                    .PointType = br.ReadInt16()
+                                    .Color = Color.FromArgb(br.ReadInt32())
+                                    .ExtFileMask = br.ReadInt16()
                                 Else
-                                    .re = String.Empty
-                                    .rf = 0
-                                    .rg = Color.Black
-                                    .rh = 0
+                                    .Audio = String.Empty
+                                    .PointType = 0
+                                    .Color = Color.Black
+                                    .ExtFileMask = 0
                                 End If
                             End With
                         Next
-                        ' SelectedCount is the point count that SaveTrackFile uses to write the
+                        ' PointCount is the point count that SaveTrackFile uses to write the
                         ' points back.
-                        RecHdr.SelectedCount = last_trk_num_in_tab
+                        RecHdr.PointCount = pointCount
                         LogH.Entries.Add(RecHdr, RecHdr.SessionKey)
                         RecHdr.Recalculate(RecHdr)
                     Next
@@ -458,9 +458,9 @@ Partial Module TrackFormatHelpers
 
                     ' Each legacy record is five Int32 = 20 bytes, and a trailing partial record
                     ' is ignored. For example, a 1010-byte file gives 50 records.
-                    LogH.SelectedCount = CInt(fs.Length \ 20)
-                    ReDim LogH.Photos(LogH.SelectedCount)
-                    For i = 0 To LogH.SelectedCount - 1
+                    LogH.PointCount = CInt(fs.Length \ 20)
+                    ReDim LogH.Points(LogH.PointCount)
+                    For i = 0 To LogH.PointCount - 1
                         bp(0) = br.ReadInt32()
                         bp(1) = br.ReadInt32()
                         bp(2) = br.ReadInt32()
@@ -469,11 +469,11 @@ Partial Module TrackFormatHelpers
                         ' An all-zero record ends the data, and the count is cut to the records
                         ' before it.
                         If (bp(0) Or bp(1) Or bp(2) Or bp(3) Or bp(4)) = 0 Then
-                            LogH.SelectedCount = i
+                            LogH.PointCount = i
                             Exit For
                         End If
                         ' convert binary to datetime format
-                        With LogH.Photos(i)
+                        With LogH.Points(i)
                             baseDate = CDate(ResourceStrings.kf(1106041024))
                             ' bp(0) packs the time as: bits 0-5 seconds, 6-11 minutes, 12-16
                             ' hours, 17-21 day, 22-25 month, 26-30 years after 2000. Day and month
@@ -485,47 +485,47 @@ Partial Module TrackFormatHelpers
                             baseDate = baseDate.AddMonths(((bp(0) >> 22) And 15) - 1)           ' mesice 
                             baseDate = baseDate.AddYears(((bp(0) >> 26) And 31) + 2000 - 1)     ' roky 
                             baseDate = baseDate.AddDays(((bp(0) >> 17) And 31) - 1)             ' dny 
-                            .qt = baseDate
-                            .qu = DmsPackedToDegrees(bp(1))                                    ' Latitude 
-                            .qv = DmsPackedToDegrees(bp(2))                                    ' Longitude 
+                            .Time = baseDate
+                            .Latitude = DmsPackedToDegrees(bp(1))                                    ' Latitude 
+                            .Longitude = DmsPackedToDegrees(bp(2))                                    ' Longitude 
                             ' bp(3) layout: bits 23-31 speed, bit 22 (4194304) the hemisphere
                             ' flag, bits 20-21 flags, bits 0-19 altitude in 0.1 m, so 12345
                             ' becomes 1234.5.
-                            .qw = CShort((bp(3) >> 23) And 511)                       ' speed 
+                            .Speed = CShort((bp(3) >> 23) And 511)                       ' speed 
                             If (bp(3) And 4194304) = 0 Then                           ' North/South, East/West 
-                                .qx = 0
+                                .Hemisphere = 0
                             Else
-                                .qx = -1
+                                .Hemisphere = -1
                             End If
-                            .qy = CShort((bp(3) >> 20) And 3)                      ' flags 
-                            .qz = CSng((bp(3) And 1048575) / 10)                    ' altitude in 0.1m 
+                            .Flags = CShort((bp(3) >> 20) And 3)                      ' flags 
+                            .Altitude = CSng((bp(3) And 1048575) / 10)                    ' altitude in 0.1m 
                             ' bp(4) layout: bits 9-23 depth in 0.1 m, bits 0-8 temperature as
                             ' stored.
-                            .ra = CSng(((bp(4) >> 9) And 32767) / 10)               ' depth in 0.1m 
-                            .rb = bp(4) And 511                                 ' temperature 
+                            .Depth = CSng(((bp(4) >> 9) And 32767) / 10)               ' depth in 0.1m 
+                            .Temperature = bp(4) And 511                                 ' temperature 
                         End With
 
                     Next
-                    ' After a full loop, i equals SelectedCount, because a VB For leaves the
+                    ' After a full loop, i equals PointCount, because a VB For leaves the
                     ' counter one past the limit. After Exit For it is the index of the zero
                     ' record.
-                    last_trk_num_in_tab = i
+                    pointCount = i
                     LogH.PhotoCount = 0
-                    LogH.PageIndex = last_trk_num_in_tab
+                    LogH.PageIndex = pointCount
                     LogH.SourcePath = String.Empty
                     LogH.TargetPath = String.Empty
                     LogH.LastModified = Now
                     LogH.FileName = String.Empty
                     LogH.Caption = String.Empty
                     LogH.ZoomLevel = 0
-                    LogH.FilterMode = 0
-                    LogH.SelectedCount = last_trk_num_in_tab
+                    LogH.TimeZoneMinutes = 0
+                    LogH.PointCount = pointCount
                 End If
                 LoadTrackFile = True
             Catch e As Exception
                 ' Any read error, including a truncated file, ends here. LogH may already be
                 ' partly filled when False is returned.
-                MsgBox(ResourceStrings.kf(1106041034) + last_trk_num_in_file + ResourceStrings.kf(1106041067) + e.Message, MsgBoxStyle.Exclamation, ResourceStrings.kf(1106040989))
+                MsgBox(ResourceStrings.kf(1106041034) + fileName + ResourceStrings.kf(1106041067) + e.Message, MsgBoxStyle.Exclamation, ResourceStrings.kf(1106040989))
                 Return False
             Finally
                 If Not br Is Nothing Then br.Close()
@@ -558,7 +558,7 @@ Partial Module TrackFormatHelpers
                 bw.Write(RecHdr.FileName)                              ' channel (ABCD...)
                 bw.Write(RecHdr.Caption)                            ' Session name
                 bw.Write(RecHdr.ZoomLevel)                             ' Time zone
-                bw.Write(RecHdr.FilterMode)                             ' Time zone  minutes
+                bw.Write(RecHdr.TimeZoneMinutes)                             ' Time zone  minutes
                 bw.Write(RecHdr.DefaultFolder)                            ' device name
                 bw.Write(String.Empty)   ' gps name
                 bw.Write(String.Empty)   ' gps version
@@ -581,31 +581,31 @@ Partial Module TrackFormatHelpers
                 bw.Write(maxt)
                 For Each RecHdr1 As MainWindow In RecHdr.Entries
                     If RecHdr1.IsReady Then
-                        bw.Write(RecHdr1.SelectedCount)                    ' items count
+                        bw.Write(RecHdr1.PointCount)                    ' items count
                         bw.Write(RecHdr1.PhotoCount)                    ' device number
                         bw.Write(RecHdr1.PageIndex)
                         bw.Write(RecHdr1.SessionKey)                    ' Log notice
-                        For i As Integer = 0 To RecHdr1.SelectedCount - 1
-                            With RecHdr1.Photos(i)
-                                lint = .qt.ToBinary()
+                        For i As Integer = 0 To RecHdr1.PointCount - 1
+                            With RecHdr1.Points(i)
+                                lint = .Time.ToBinary()
                                 bw.Write(lint)      ' Time
-                                bw.Write(.qu)
-                                bw.Write(.qv)
-                                bw.Write(.qw)
-                                bw.Write(.qx)
-                                bw.Write(.qy)
-                                bw.Write(.qz)
-                                bw.Write(.ra)
-                                bw.Write(.rb)
+                                bw.Write(.Latitude)
+                                bw.Write(.Longitude)
+                                bw.Write(.Speed)
+                                bw.Write(.Hemisphere)
+                                bw.Write(.Flags)
+                                bw.Write(.Altitude)
+                                bw.Write(.Depth)
+                                bw.Write(.Temperature)
                                 bw.Write(.rc)
-                                ' BinaryWriter throws on a Nothing string, so rd and re must be at
+                                ' BinaryWriter throws on a Nothing string, so Video and Audio must be at
                                 ' least String.Empty, as ResetPointRecord and LoadTrackFile leave
                                 ' them.
-                                bw.Write(.rd)                            ' video
-                                bw.Write(.re)                            ' audio
-                                bw.Write(.rf)  ' type name
-                                bw.Write(.rg.ToArgb())  ' color name
-                                bw.Write(.rh)  ' extfile mask
+                                bw.Write(.Video)                            ' video
+                                bw.Write(.Audio)                            ' audio
+                                bw.Write(.PointType)  ' type name
+                                bw.Write(.Color.ToArgb())  ' color name
+                                bw.Write(.ExtFileMask)  ' extfile mask
                             End With
                         Next
                     End If
@@ -636,10 +636,10 @@ Partial Module TrackFormatHelpers
         i = 0
         Do
             If PtCnt + i >= LogsPt.Length Then Exit Do
-            sum += LogsPt(PtCnt + i).qz
+            sum += LogsPt(PtCnt + i).Altitude
             i += 1
         Loop While i <= 5
-        ' Averages up to six qz values from PtCnt, fewer near the array end. For example,
+        ' Averages up to six Altitude values from PtCnt, fewer near the array end. For example,
         ' 10,12,14,10,12,14 gives 72/6 = 12, plus 1 gives 13. If PtCnt is at or past the end, i
         ' stays 0, and 0/0 gives NaN, which CInt rejects.
         ReturnValue = CInt((sum / i) + 1)
@@ -873,8 +873,8 @@ Partial Module TrackFormatHelpers
             Using sw As New StreamWriter(mTypeName)
                 If Not KMLStart(sw, mTypeCode, True) Then Return False
                 For Each entry As MainWindow In mTrack.Entries
-                    For i As Integer = 0 To entry.SelectedCount - 1
-                        sw.WriteLine(GpsConv(entry.Photos(i).qv) & "," & GpsConv(entry.Photos(i).qu) & "," & GpsConv(entry.Photos(i).qz))
+                    For i As Integer = 0 To entry.PointCount - 1
+                        sw.WriteLine(GpsConv(entry.Points(i).Longitude) & "," & GpsConv(entry.Points(i).Latitude) & "," & GpsConv(entry.Points(i).Altitude))
                     Next
                 Next
                 KMLClose(sw)

@@ -367,18 +367,18 @@ Partial Public Class frmMain
         Try
             With _analyser
                 ' Degrees are turned into radians by multiplying by π/180, and the cosine of the
-                ' midpoint of Speed and Bearing narrows the horizontal span. For example, PanY −
-                ' PanX = 0.01 with a midpoint of 60° gives dist = 0.01 × 60000 × 0.5 = 300 and
+                ' midpoint of the latitudes narrows the horizontal span. For example, a longitude
+                ' span of 0.01 with a midpoint of 60° gives dist = 0.01 × 60000 × 0.5 = 300 and
                 ' rangeX = 300 / 1.15 ≈ 260.9.
-                dist = CSng((.PanY - .PanX) * 60000.0 * Math.Cos(0.017453292519943278 * ((.Speed + .Bearing) / 2)))
+                dist = CSng((.MaxLongitude - .MinLongitude) * 60000.0 * Math.Cos(0.017453292519943278 * ((.MaxLatitude + .MinLatitude) / 2)))
                 rangeX = CSng(dist / 1.15)
-                dist = CSng((.Speed - .Bearing) * 60000.0)
+                dist = CSng((.MaxLatitude - .MinLatitude) * 60000.0)
                 rangeY = CSng(dist / 0.8)
                 ' InvokeScript passes these arguments by position: the centre as two midpoints,
                 ' then the larger of the two ranges scaled by 3.28084, then 0.15. Taking the
                 ' larger range keeps both spans in view.
-                pD = New Object(3) {(.Speed + .Bearing) / 2,
-                                    (.PanY + .PanX) / 2,
+                pD = New Object(3) {(.MaxLatitude + .MinLatitude) / 2,
+                                    (.MaxLongitude + .MinLongitude) / 2,
                                     Math.Max(rangeY, rangeX) * 3.28084F,
                                     0.15}
 

@@ -441,9 +441,9 @@ Partial Public Class frmMain
             diffsecs = Int32.MaxValue
             FoundIdx = Int32.MaxValue
 
-            For SegmentIdx = 0 To Waypoint.Offset - 1
+            For SegmentIdx = 0 To Waypoint.MatchCount - 1
 
-              datediff = Waypoint.Thumbnails(SegmentIdx).qt - DateTimeTaken
+              datediff = Waypoint.MatchPoints(SegmentIdx).Time - DateTimeTaken
 
               ' CInt rounds half to even, so 60.5 s counts as 60 and 61.5 s as 62.
               diffsecs = CInt(datediff.TotalSeconds)
@@ -461,9 +461,9 @@ Partial Public Class frmMain
                     If Math.Abs(diffsecs) < Math.Abs(threshdiffsecs) Then
 
                       threshdiffsecs = diffsecs
-                      GPSLat = Waypoint.Thumbnails(SegmentIdx).qu
-                      GPSLon = Waypoint.Thumbnails(SegmentIdx).qv
-                      GPSEle = Waypoint.Thumbnails(SegmentIdx).qz
+                      GPSLat = Waypoint.MatchPoints(SegmentIdx).Latitude
+                      GPSLon = Waypoint.MatchPoints(SegmentIdx).Longitude
+                      GPSEle = Waypoint.MatchPoints(SegmentIdx).Altitude
                       foundmatch = True
                       FoundIdx = diffsecs
 
@@ -581,14 +581,14 @@ Partial Public Class frmMain
 
             .DefaultTitle = thmpnlsview.EntryName
             .PhotoCount = 0
-            .PageIndex = .SelectedCount
+            .PageIndex = .PointCount
             ' LoadTrackFile may have added the route already, so it reaches the track set once.
             If Not _analyser.Entries.Contains(.SessionKey) Then _analyser.Entries.Add(thmpnls, thmpnls.SessionKey, Nothing, Nothing)
             .Recalculate(thmpnls)
             .SourcePath = String.Empty
             .TargetPath = String.Empty
             .Caption = String.Empty
-            .FilterMode = 0
+            .TimeZoneMinutes = 0
 
           End With
 

@@ -14,17 +14,17 @@ Public Class RuleTests
     Private Shared Function SavedTrack(ByVal version As Short, Optional ByVal cut As Integer = 0) As String
         Dim log As New MainWindow(Nothing)
         log.SourcePath = "source" : log.TargetPath = "target" : log.Caption = "caption"
-        log.ZoomLevel = 3 : log.FilterMode = 2 : log.DefaultDpi = 96
+        log.ZoomLevel = 3 : log.TimeZoneMinutes = 2 : log.DefaultDpi = 96
         log.Latitude = 48.5 : log.Longitude = 11.25 : log.Altitude = 500
         log.State.GridX = 4 : log.State.GridY = 5
-        ReDim log.Photos(2)
+        ReDim log.Points(2)
         For i As Integer = 0 To 1
-            TrackFormatHelpers.ResetPointRecord(log.Photos(i))
-            log.Photos(i).qt = Taken.AddSeconds(i)
-            log.Photos(i).qu = 48 + i : log.Photos(i).qv = 11 + i : log.Photos(i).qz = 400 + i
-            log.Photos(i).rd = "video" : log.Photos(i).rg = Color.Red
+            TrackFormatHelpers.ResetPointRecord(log.Points(i))
+            log.Points(i).Time = Taken.AddSeconds(i)
+            log.Points(i).Latitude = 48 + i : log.Points(i).Longitude = 11 + i : log.Points(i).Altitude = 400 + i
+            log.Points(i).Video = "video" : log.Points(i).Color = Color.Red
         Next
-        log.SelectedCount = 2
+        log.PointCount = 2
         log.Entries.Add(log, log.SessionKey)
         Dim path = IO.Path.Combine(TestData.Folder(), "log.trk")
         TrackFormatHelpers.SaveTrackFile(path, log)
@@ -40,20 +40,20 @@ Public Class RuleTests
                    Dim loaded As New MainWindow(Nothing)
                    Assert.True(TrackFormatHelpers.LoadTrackFile(SavedTrack(11), loaded))
                    Assert.Equal({"source", "target", "caption"}, {loaded.SourcePath, loaded.TargetPath, loaded.Caption})
-                   Assert.Equal({3S, 2S}, {loaded.ZoomLevel, loaded.FilterMode})
+                   Assert.Equal({3S, 2S}, {loaded.ZoomLevel, loaded.TimeZoneMinutes})
                    Assert.Equal({48.5, 11.25, 500.0}, {loaded.Latitude, loaded.Longitude, loaded.Altitude})
                    Assert.Equal({96, 4, 5}, {loaded.DefaultDpi, loaded.State.GridX, loaded.State.GridY})
-                   Assert.Equal(2, loaded.SelectedCount)
-                   Assert.Equal(Taken.AddSeconds(1), loaded.Photos(1).qt)
-                   Assert.Equal({49.0, 12.0}, {loaded.Photos(1).qu, loaded.Photos(1).qv})
-                   Assert.Equal(401.0F, loaded.Photos(1).qz)
-                   Assert.Equal("video", loaded.Photos(1).rd)
-                   Assert.Equal(Color.Red.ToArgb(), loaded.Photos(1).rg.ToArgb())
+                   Assert.Equal(2, loaded.PointCount)
+                   Assert.Equal(Taken.AddSeconds(1), loaded.Points(1).Time)
+                   Assert.Equal({49.0, 12.0}, {loaded.Points(1).Latitude, loaded.Points(1).Longitude})
+                   Assert.Equal(401.0F, loaded.Points(1).Altitude)
+                   Assert.Equal("video", loaded.Points(1).Video)
+                   Assert.Equal(Color.Red.ToArgb(), loaded.Points(1).Color.ToArgb())
 
                    ' Versions 8 to 10 store the time zone in hours.
                    Dim older As New MainWindow(Nothing)
                    Assert.True(TrackFormatHelpers.LoadTrackFile(SavedTrack(10), older))
-                   Assert.Equal(120S, older.FilterMode)
+                   Assert.Equal(120S, older.TimeZoneMinutes)
 
                    Assert.False(TrackFormatHelpers.LoadTrackFile(SavedTrack(12), New MainWindow(Nothing)))
                    Assert.False(TrackFormatHelpers.LoadTrackFile(SavedTrack(11, cut:=10), New MainWindow(Nothing)))

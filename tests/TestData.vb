@@ -20,15 +20,15 @@ Friend Module TestData
     Friend Function Track(ByVal times() As Date) As String
         Dim path = IO.Path.Combine(Folder(), "route.trk")
         Dim log As New MainWindow(Nothing)
-        ReDim log.Photos(times.Length)
+        ReDim log.Points(times.Length)
         For i As Integer = 0 To times.Length - 1
-            TrackFormatHelpers.ResetPointRecord(log.Photos(i))
-            log.Photos(i).qt = times(i)
-            log.Photos(i).qu = 10 + i
-            log.Photos(i).qv = 20 + i
-            log.Photos(i).qz = 300 + i
+            TrackFormatHelpers.ResetPointRecord(log.Points(i))
+            log.Points(i).Time = times(i)
+            log.Points(i).Latitude = 10 + i
+            log.Points(i).Longitude = 20 + i
+            log.Points(i).Altitude = 300 + i
         Next
-        log.SelectedCount = times.Length
+        log.PointCount = times.Length
         log.Entries.Add(log, log.SessionKey)
         TrackFormatHelpers.SaveTrackFile(path, log)
         Return path
