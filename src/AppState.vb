@@ -8,7 +8,7 @@ Module AppState
     Friend IsUpdating As Boolean
     Friend StartupCount As Short = 0
     Friend IsFirstRun As Boolean = False
-    Friend IsTrialExpired As Boolean = False
+    Friend IsOnline As Boolean = False
     Friend ActiveLevel As CommandTarget_enum = CommandTarget_enum.Both
     ''' <summary>
     ''' Keyed by each MainWindow's SessionKey; DefaultWorkFolder and DefaultWidth stand in when a

@@ -28,12 +28,12 @@ Partial Public NotInheritable Class TimerSettingsForm
     End Sub
 
     Private Function OffsetSeconds() As Integer
-        Return CInt(((Shown(nudDays) * 24 + Shown(nudHours)) * 60 + Shown(nudMins)) * 60 + Shown(nudSecs))
+        Return CInt(((FieldValue(nudDays) * 24 + FieldValue(nudHours)) * 60 + FieldValue(nudMins)) * 60 + FieldValue(nudSecs))
     End Function
 
     ' What the field shows, kept within its bounds: under Mono a typed number may stay in Text
     ' and never reach Value.
-    Private Shared Function Shown(ByVal field As NumericUpDown) As Decimal
+    Private Shared Function FieldValue(ByVal field As NumericUpDown) As Decimal
         Return Math.Max(field.Minimum, Math.Min(field.Maximum, CDec(Val(field.Text))))
     End Function
 

@@ -109,7 +109,7 @@ Public Class frmGetVersion
 
         Try
             If Not My.Computer.Network.IsAvailable Then Exit Sub
-            If Not AppState.IsTrialExpired Then Exit Sub
+            If Not AppState.IsOnline Then Exit Sub
 
             My.Computer.Network.DownloadFile(LicenseCheck.URL_TO_DOWNLOAD_CHANGELOG & FN, My.Computer.FileSystem.SpecialDirectories.Temp & "\ChgL_current.txt", LicenseCheck.USER_TO_CONNECT, LicenseCheck.PASS_TO_CONNECT, False, 5000, True)
             rest = My.Computer.FileSystem.ReadAllText(My.Computer.FileSystem.SpecialDirectories.Temp & "\ChgL_current.txt")
@@ -121,7 +121,7 @@ Public Class frmGetVersion
 
             If Not rest = String.Empty Then
 
-                AppState.IsTrialExpired = True
+                AppState.IsOnline = True
 
                 ' Every changelog line, the last one included, must end with CRLF; otherwise
                 ' IndexOf returns -1, Remove throws and the catch closes the form.

@@ -123,7 +123,7 @@ Partial Public Class frmMain
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' is Internet connection
-            AppState.IsTrialExpired = My.Computer.Network.Ping(ResourceStrings.GetText(1106049820), 1000)
+            AppState.IsOnline = My.Computer.Network.Ping(ResourceStrings.GetText(1106049820), 1000)
 
             hpGTrek.HelpNamespace = System.Windows.Forms.Application.StartupPath & ResourceStrings.GetText(1106049800)
 
@@ -137,7 +137,7 @@ Partial Public Class frmMain
 
             ' This flag holds the result of the ping at load with its 1000 ms timeout. When true
             ' the web map is used; otherwise a static bitmap sized to HT_Image is shown.
-            If (AppState.IsTrialExpired) Then
+            If (AppState.IsOnline) Then
 
                 thisFrm = Me
 
@@ -321,7 +321,7 @@ Partial Public Class frmMain
             End If
             ' Script calls are dropped until _isBusy is set, and geReady sets it. A call made
             ' before the page reports ready therefore has no effect on the map.
-            If AppState.IsTrialExpired AndAlso _isBusy Then
+            If AppState.IsOnline AndAlso _isBusy Then
                 webInfo.Document.InvokeScript(fnk, fnkParam)
             End If
 
@@ -440,8 +440,8 @@ Partial Public Class frmMain
     'Check extension against the list of formats
     Friend Function isExtension(ByVal extension As String) As Boolean
         Try
-            For Each item As String In _localizedTexts
-                ' The comparison ignores case. An empty _localizedTexts list, or an exception in
+            For Each item As String In _extensions
+                ' The comparison ignores case. An empty _extensions list, or an exception in
                 ' the loop, leaves the result False.
                 If extension.ToLower = item.ToLower Then
                     isExtension = True

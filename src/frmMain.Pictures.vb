@@ -44,7 +44,7 @@ Partial Public Class frmMain
 
         If TempSel(i) Then
           ' The cache entry is removed under the file name held in the row, the same key
-          ' OnRefreshDates and ExportZipArchive use to add readers.
+          ' OnMatchClick and ExportZipArchive use to add readers.
           ImageCollection.Remove(exifTags.Rows(i).Cells(ResourceStrings.GetString(1106048911)).Value)
           exifTags.Rows.RemoveAt(i)
         End If
@@ -63,7 +63,7 @@ Partial Public Class frmMain
     End Try
   End Sub
 
-  Private Sub OnSortClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmItemCopy.Click
+  Private Sub OnRemoveClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmItemCopy.Click
     RemoveSelectedRows(CShort(_currentIndex))
   End Sub
 
@@ -74,7 +74,7 @@ Partial Public Class frmMain
     Dim attributes As New ImageAttributes
     Dim sourceRect As Rectangle
     Dim frame As Bitmap
-    Dim g As Graphics
+    Dim g As Graphics = Nothing
 
     sourceRect = Rectangle.Round(_originalImage.GetBounds(GraphicsUnit.Pixel))
 
@@ -341,12 +341,12 @@ Partial Public Class frmMain
 
 #Region "Image Menu"
 
-  Private Sub OnRefreshDates(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExpandData.Click, btnQuickView.Click
+  Private Sub OnMatchClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExpandData.Click, btnQuickView.Click
 
     Dim GPSEle As Single
     Dim GPSLat As Double
     Dim GPSLon As Double
-    Dim Waypoint As MainWindow
+    Dim Route As MainWindow
     Dim attrval As String
 
     Dim myFormatDateTime As CultureInfo = New CultureInfo("de-DE")
@@ -358,7 +358,7 @@ Partial Public Class frmMain
     Dim FoundIdx As Int32
     Dim foundmatch As Boolean
     Dim DateTimeTaken As DateTime
-    Dim SegmentIdx As Int32
+    Dim PointIdx As Int32
     Dim diffsecs As Int32
 
     Dim SplitDateTimeText() As String
@@ -436,14 +436,14 @@ Partial Public Class frmMain
         ' This Do runs only once. It exists so that Exit Do can leave both the entry loop and the
         ' point loop in one step.
         Do
-          For Each Waypoint In _analyser.Entries
+          For Each Route In _analyser.Entries
 
             diffsecs = Int32.MaxValue
             FoundIdx = Int32.MaxValue
 
-            For SegmentIdx = 0 To Waypoint.MatchCount - 1
+            For PointIdx = 0 To Route.MatchCount - 1
 
-              datediff = Waypoint.MatchPoints(SegmentIdx).Time - DateTimeTaken
+              datediff = Route.MatchPoints(PointIdx).Time - DateTimeTaken
 
               ' CInt rounds half to even, so 60.5 s counts as 60 and 61.5 s as 62.
               diffsecs = CInt(datediff.TotalSeconds)
@@ -461,9 +461,9 @@ Partial Public Class frmMain
                     If Math.Abs(diffsecs) < Math.Abs(threshdiffsecs) Then
 
                       threshdiffsecs = diffsecs
-                      GPSLat = Waypoint.MatchPoints(SegmentIdx).Latitude
-                      GPSLon = Waypoint.MatchPoints(SegmentIdx).Longitude
-                      GPSEle = Waypoint.MatchPoints(SegmentIdx).Altitude
+                      GPSLat = Route.MatchPoints(PointIdx).Latitude
+                      GPSLon = Route.MatchPoints(PointIdx).Longitude
+                      GPSEle = Route.MatchPoints(PointIdx).Altitude
                       foundmatch = True
                       FoundIdx = diffsecs
 
@@ -532,7 +532,7 @@ Partial Public Class frmMain
 
     Dim ReconView As TimerSettingsForm
 
-    ReconView = New TimerSettingsForm(AppState.IsTrialExpired)
+    ReconView = New TimerSettingsForm(AppState.IsOnline)
 
     Try
 
@@ -552,12 +552,11 @@ Partial Public Class frmMain
 
   End Sub
 
-  Private Sub OnAddGroupClick(ByVal sender As Object, ByVal e As EventArgs) Handles m_ExportXML1.Click, btnOpenImage.Click
+  Private Sub OnAddRouteClick(ByVal sender As Object, ByVal e As EventArgs) Handles m_ExportXML1.Click, btnOpenImage.Click
 
     Try
-      Dim thmpnlsview As EntryDialog
-      Dim thmpnls As MainWindow
-      Dim firstfilename As String
+      Dim trackView As EntryDialog
+      Dim track As MainWindow
 
       If IsReconcileAvailable() Then
 
@@ -567,24 +566,23 @@ Partial Public Class frmMain
 
         ' An empty _analyser is edited in place. Otherwise the dialog gets a new MainWindow.
         If _analyser.Entries.Count = 0 Then
-          thmpnls = _analyser
+          track = _analyser
         Else
-          thmpnls = New MainWindow(Nothing)
+          track = New MainWindow(Nothing)
         End If
 
-        thmpnlsview = New EntryDialog(thmpnls)
+        trackView = New EntryDialog(track)
 
-        If thmpnlsview.ShowDialog(Me) = DialogResult.OK Then
+        If trackView.ShowDialog(Me) = DialogResult.OK Then
 
-          firstfilename = thmpnlsview.EntryName
-          With thmpnls
+          With track
 
-            .DefaultTitle = thmpnlsview.EntryName
+            .DefaultTitle = trackView.EntryName
             .PhotoCount = 0
             .PageIndex = .PointCount
             ' LoadTrackFile may have added the route already, so it reaches the track set once.
-            If Not _analyser.Entries.Contains(.SessionKey) Then _analyser.Entries.Add(thmpnls, thmpnls.SessionKey, Nothing, Nothing)
-            .Recalculate(thmpnls)
+            If Not _analyser.Entries.Contains(.SessionKey) Then _analyser.Entries.Add(track, track.SessionKey, Nothing, Nothing)
+            .Recalculate(track)
             .SourcePath = String.Empty
             .TargetPath = String.Empty
             .Caption = String.Empty
@@ -597,7 +595,7 @@ Partial Public Class frmMain
 
           _analyser.Recalculate(_analyser)
 
-          If AppState.IsTrialExpired Then
+          If AppState.IsOnline Then
             ShowCamPosition()
           End If
 
@@ -638,7 +636,7 @@ Partial Public Class frmMain
     Dim tempFile As String
     Dim row As Short
     Dim trackFormat As String
-    Dim zip As ZipFile
+    Dim zip As ZipFile = Nothing
     Dim logo As Image
     Dim leg As TrackFormatHelpers.TrackLeg
     Dim thumb As Bitmap

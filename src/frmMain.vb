@@ -122,7 +122,7 @@ Partial Public Class frmMain
     ''' instance moves any Handles-bound handlers to that instance.
     ''' </summary>
     Friend WithEvents _analyser As MainWindow = New MainWindow(Nothing)
-    Private _localizedTexts As String() = {"landscape", "city", "photo", "asia", "trip", "samsung", "CDMA", "mobile", "sedona", "arizona"}
+    Private _extensions As String() = {"landscape", "city", "photo", "asia", "trip", "samsung", "CDMA", "mobile", "sedona", "arizona"}
     Private _markerCount As Integer
     Private _selectedRow As Integer
     Private _isInitialized As Boolean = True
