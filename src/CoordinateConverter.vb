@@ -1,5 +1,3 @@
-Imports System.Security.Permissions
-
 Friend Module CoordinateConverter
 
 #Region "Functions"

@@ -1,7 +1,4 @@
-Imports System.Runtime.InteropServices
-Imports System.Drawing
-Imports System.Drawing.imaging
-Imports Microsoft.VisualBasic
+Imports System.Drawing.Imaging
 Imports System.IO
 Imports System.Text
 
@@ -77,11 +74,10 @@ Partial Friend NotInheritable Class ExifReader
 
     Private Sub SetTag(ByVal index As Short, ByVal tagId As Integer, _
                    ByVal kind As TagFormat, ByVal value As String)
-        Dim i As Integer = index
-        _tags(i).TagId = tagId
-        _tags(i).Value = value
-        _tags(i).Format = kind
-        _tags(i).Note = String.Empty
+        _tags(index).TagId = tagId
+        _tags(index).Value = value
+        _tags(index).Format = kind
+        _tags(index).Note = String.Empty
     End Sub
 
     Friend Sub RunExifTool(ByVal imagePath As String, _
@@ -187,10 +183,9 @@ Partial Friend NotInheritable Class ExifReader
                 text = text.Replace(ResourceStrings.kf(1106035149), ResourceStrings.kf(1106045968))
                 text = text.Replace(ResourceStrings.kf(1106035185), String.Empty)
                 text = text.Replace(ResourceStrings.kf(1106035193), String.Empty)
-                Dim dms As String = text
 
                 ' now get the degrees, minutes, seconds out of the string
-                Dim parts() As String = dms.Split(New Char() _
+                Dim parts() As String = text.Split(New Char() _
                                              {" "c})
 
                 Dim degrees As Double = parts(0) + (parts(1) / 60) + (parts(2) / 3600)
@@ -207,10 +202,9 @@ Partial Friend NotInheritable Class ExifReader
                 text = text.Replace(ResourceStrings.kf(1106035149), ResourceStrings.kf(1106045968))
                 text = text.Replace(ResourceStrings.kf(1106035185), String.Empty)
                 text = text.Replace(ResourceStrings.kf(1106035193), String.Empty)
-                Dim dms As String = text
 
                 ' now get the degrees, minutes, seconds out of the string
-                Dim parts() As String = dms.Split(New Char() _
+                Dim parts() As String = text.Split(New Char() _
                                              {" "c})
 
                 Dim degrees As Double = parts(0) + (parts(1) / 60) + (parts(2) / 3600)
@@ -450,9 +444,8 @@ Partial Friend NotInheritable Class ExifReader
 
     Private Function GetEncoderInfo(ByVal mimeType As String) As System.Drawing.Imaging.ImageCodecInfo
         Dim encoders As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
-        Dim start, i As Integer
-        start = 0
-        For i = start To encoders.Length - 1
+        Dim i As Integer
+        For i = 0 To encoders.Length - 1
             If encoders(i).MimeType = mimeType Then
                 Return encoders(i)
             End If
@@ -472,8 +465,6 @@ Partial Friend NotInheritable Class ExifReader
             Dim startInfo As New ProcessStartInfo
             startInfo.FileName = _exifToolPath
             Dim exifTool As Process
-            startInfo = New ProcessStartInfo
-            startInfo.FileName = _exifToolPath
 
             If _useLegacyArgs = False Then
                 startInfo.Arguments = _

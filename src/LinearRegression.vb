@@ -1,5 +1,3 @@
-Imports System
-
 Friend Module LinearRegression
 
 #Region "Functions"

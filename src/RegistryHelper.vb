@@ -1,7 +1,5 @@
 Option Strict On
 
-Imports System
-Imports System.Reflection
 Imports Microsoft.Win32
 
 

@@ -1,6 +1,5 @@
 Option Strict On
 Option Explicit On
-Imports System
 
 Partial Public NotInheritable Class TimerSettingsForm
     Friend ResultCode As Integer

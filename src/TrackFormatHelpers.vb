@@ -113,9 +113,7 @@ Partial Module TrackFormatHelpers
             End If
             ' The 16 hex digits are reinterpreted as IEEE 754 bits. "3FF0000000000000" with
             ' IntelOrder False, or "000000000000F03F" with True, gives 1.0.
-            Dim v As Long = Convert.ToInt64(s, 16)
-            Dim d As Double = BitConverter.Int64BitsToDouble(v)
-            Return d
+            Return BitConverter.Int64BitsToDouble(Convert.ToInt64(s, 16))
         Catch e As Exception
             Throw
         End Try
@@ -147,7 +145,7 @@ Partial Module TrackFormatHelpers
             ' On a little-endian machine "3F800000" with IntelOrder True and "0000803F" with False
             ' both give 1.0. Only the first 4 bytes of bval are used. More than 18 hex digits
             ' overrun bval.
-            Return CSng(BitConverter.ToSingle(bval, 0))
+            Return BitConverter.ToSingle(bval, 0)
         Catch e As Exception
             Throw
         End Try
@@ -632,7 +630,6 @@ Partial Module TrackFormatHelpers
     Private Function GpsAve(ByVal PtCnt As Integer, ByRef LogsPt() As OutputState.TrackPoint) As Integer
         Dim sum As Single = 0
         Dim i As Int16
-        Dim ReturnValue As Integer
         i = 0
         Do
             If PtCnt + i >= LogsPt.Length Then Exit Do
@@ -642,9 +639,7 @@ Partial Module TrackFormatHelpers
         ' Averages up to six Altitude values from PtCnt, fewer near the array end. For example,
         ' 10,12,14,10,12,14 gives 72/6 = 12, plus 1 gives 13. If PtCnt is at or past the end, i
         ' stays 0, and 0/0 gives NaN, which CInt rejects.
-        ReturnValue = CInt((sum / i) + 1)
-
-        Return ReturnValue
+        Return CInt((sum / i) + 1)
     End Function
 
     ''' <summary>Start KML file</summary>
@@ -751,12 +746,11 @@ Partial Module TrackFormatHelpers
         ' X is longitude and Y latitude. Degrees times 60 give arc minutes, the longitude part is
         ' scaled by cos of P1's latitude, and each minute counts 1853.18 m. For example, 1 degree
         ' of latitude gives 111190.8 m. The result is in metres.
-        Dim R3 As Double = Math.Sqrt(Math.Pow(R1, 2) + Math.Pow(R2, 2)) * 1853.18  ' return distance in meters
-        Return R3
+        Return Math.Sqrt(Math.Pow(R1, 2) + Math.Pow(R2, 2)) * 1853.18  ' return distance in meters
     End Function
 
     ' compute three dimensional vector from lat, lon and alt
-    Private Function ConvertGeodeticToEcef(ByVal g As Vector3D) As Object
+    Private Function ConvertGeodeticToEcef(ByVal g As Vector3D) As Vector3D
         Dim clat As Double = Math.Sin(g.X * Math.PI / 180.0)
         Dim slat As Double = Math.Cos(g.X * Math.PI / 180.0)
         Dim clon As Double = Math.Sin(g.Y * Math.PI / 180.0)
@@ -767,8 +761,7 @@ Partial Module TrackFormatHelpers
         Dim x As Double = N * slat * slon
         Dim y As Double = N * clon
         Dim z As Double = N * -clat * slon
-        Dim r3 As New Vector3D(x, y, z)
-        Return r3
+        Return New Vector3D(x, y, z)
     End Function
 
     ' compute dot product of two 3 dimensional vectors
@@ -778,8 +771,7 @@ Partial Module TrackFormatHelpers
 
     ' Multiplicates a 3 dimensional vector with a scalar.
     Private Function Scale(ByVal v1 As Vector3D, ByVal scalar As Double) As Vector3D
-        Dim v2 As New Vector3D(v1.X * scalar, v1.Y * scalar, v1.Z * scalar)
-        Return v2
+        Return New Vector3D(v1.X * scalar, v1.Y * scalar, v1.Z * scalar)
     End Function
 
     ' VectorMagnitude returns the length/magnitude of the vector.
@@ -802,18 +794,14 @@ Partial Module TrackFormatHelpers
         ' Rounding can take the product of two unit vectors just past 1, where Acos has no value.
         Dim angle As Double = Math.Acos(Math.Max(-1.0, Math.Min(1.0, dotProd)))
         ' The angle is in radians, so 0.001 rad gives 6378.1 m.
-        Dim arcLen As Double = smEarthR * angle
-        Return arcLen
+        Return smEarthR * angle
     End Function
 
     ' Computes vector difference between two geodetic coordinates.
     Private Function TrkDif(ByVal bg1 As Vector3D, ByVal bg2 As Vector3D) As Double
         ' Any exception is swallowed, and the function then returns 0.
         Try
-            Dim v1 As Vector3D = DirectCast(ConvertGeodeticToEcef(bg1), Vector3D)
-            Dim v2 As Vector3D = DirectCast(ConvertGeodeticToEcef(bg2), Vector3D)
-            Dim theVal As Double = ArcLength(v1, v2)
-            Return theVal
+            Return ArcLength(ConvertGeodeticToEcef(bg1), ConvertGeodeticToEcef(bg2))
         Catch ex As Exception
         End Try
     End Function

@@ -113,11 +113,9 @@ Partial Public Class frmMain
     End Sub
 
     Private Function UTF8_To_String(ByVal bytes As Byte()) As String
-        Dim utf8 As System.Text.Encoding = System.Text.Encoding.UTF8
         ' Byte sequences that are not valid UTF-8 become U+FFFD replacement characters instead of
         ' raising an error.
-        Dim utfString As String = utf8.GetString(bytes)
-        Return utfString
+        Return Encoding.UTF8.GetString(bytes)
     End Function
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -20,8 +20,7 @@ Partial Public Class frmMain
 #Region "File Menu Events"
   Private Sub RemoveSelectedRows(ByVal index As Short)
     Dim TempSel(-1) As Boolean
-    Dim FirstSelRowIndex As Int32 = 0
-    FirstSelRowIndex = -1
+    Dim FirstSelRowIndex As Int32 = -1
 
     Try
       ' Selection is copied into TempSel before any removal, because removing rows changes both
