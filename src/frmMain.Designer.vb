@@ -9,7 +9,7 @@ Partial Public Class frmMain
         Me.btnClose = New System.Windows.Forms.Button()
         Me.db_Welcome = New System.Windows.Forms.OpenFileDialog()
         Me.MainMenu = New System.Windows.Forms.MenuStrip()
-        Me.m_a = New System.Windows.Forms.ToolStripMenuItem()
+        Me.m_Files = New System.Windows.Forms.ToolStripMenuItem()
         Me.m_Open = New System.Windows.Forms.ToolStripMenuItem()
         Me.m_HelpWelcomeDialog = New System.Windows.Forms.ToolStripMenuItem()
         Me.m_ShowHatT = New System.Windows.Forms.ToolStripMenuItem()
@@ -41,7 +41,7 @@ Partial Public Class frmMain
         Me.m_ScripAutoUpdate = New System.Windows.Forms.ToolStripMenuItem()
         Me.m_ClearList = New System.Windows.Forms.ToolStripMenuItem()
         Me.m_ViewNormal = New System.Windows.Forms.ToolStripMenuItem()
-        Me.AjutorajoutorToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.m_Help = New System.Windows.Forms.ToolStripMenuItem()
         Me.m_HelpHelp = New System.Windows.Forms.ToolStripMenuItem()
         Me.m_HelpForum = New System.Windows.Forms.ToolStripMenuItem()
         Me.m_HelpUpdatesCheck = New System.Windows.Forms.ToolStripMenuItem()
@@ -129,19 +129,19 @@ Partial Public Class frmMain
         '
         'MainMenu
         '
-        Me.MainMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.m_a, Me.m_ViewDisplay, Me.m_ExifCategory, Me.AjutorajoutorToolStripMenuItem})
+        Me.MainMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.m_Files, Me.m_ViewDisplay, Me.m_ExifCategory, Me.m_Help})
         Me.MainMenu.Location = New System.Drawing.Point(0, 0)
         Me.MainMenu.Name = "MainMenu"
         Me.MainMenu.Size = New System.Drawing.Size(972, 24)
         Me.MainMenu.TabIndex = 4
         Me.MainMenu.Text = "MainMenu"
         '
-        'm_a
+        'm_Files
         '
-        Me.m_a.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.m_Open, Me.m_HelpWelcomeDialog, Me.m_ShowHatT, Me.m_ExportXML, Me.ToolStripMenuItem7, Me.ExpandData, Me.ToolStripMenuItem8, Me.m_Options})
-        Me.m_a.Name = "m_a"
-        Me.m_a.Size = New System.Drawing.Size(37, 20)
-        Me.m_a.Text = "Files"
+        Me.m_Files.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.m_Open, Me.m_HelpWelcomeDialog, Me.m_ShowHatT, Me.m_ExportXML, Me.ToolStripMenuItem7, Me.ExpandData, Me.ToolStripMenuItem8, Me.m_Options})
+        Me.m_Files.Name = "m_Files"
+        Me.m_Files.Size = New System.Drawing.Size(37, 20)
+        Me.m_Files.Text = "Files"
         '
         'm_Open
         '
@@ -362,12 +362,12 @@ Partial Public Class frmMain
         Me.m_ViewNormal.Text = "Normal view"
         Me.m_ViewNormal.Visible = False
         '
-        'AjutorajoutorToolStripMenuItem
+        'm_Help
         '
-        Me.AjutorajoutorToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.m_HelpHelp, Me.m_HelpForum, Me.m_HelpUpdatesCheck, Me.m_HelpAbout})
-        Me.AjutorajoutorToolStripMenuItem.Name = "AjutorajoutorToolStripMenuItem"
-        Me.AjutorajoutorToolStripMenuItem.Size = New System.Drawing.Size(44, 20)
-        Me.AjutorajoutorToolStripMenuItem.Text = "Help"
+        Me.m_Help.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.m_HelpHelp, Me.m_HelpForum, Me.m_HelpUpdatesCheck, Me.m_HelpAbout})
+        Me.m_Help.Name = "m_Help"
+        Me.m_Help.Size = New System.Drawing.Size(44, 20)
+        Me.m_Help.Text = "Help"
         '
         'm_HelpHelp
         '

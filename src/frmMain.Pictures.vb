@@ -159,7 +159,7 @@ Partial Public Class frmMain
     End Try
   End Sub
 
-  Private Sub RefreshMenuChecks(ByVal sender As Object, ByVal e As MouseEventArgs) Handles AjutorajoutorToolStripMenuItem.MouseDown
+  Private Sub RefreshMenuChecks(ByVal sender As Object, ByVal e As MouseEventArgs) Handles m_Help.MouseDown
     ' The -1 default makes a missing setting show as checked.
     m_HelpForum.Checked = RegistryHelper.ReadIntSetting(ResourceStrings.GetString(1106045077), -1) <> 0
 

@@ -14,7 +14,7 @@ Partial Public Class frmMain
     Friend WithEvents btnClose As System.Windows.Forms.Button
     Friend WithEvents db_Welcome As System.Windows.Forms.OpenFileDialog
     Friend WithEvents MainMenu As System.Windows.Forms.MenuStrip
-    Friend WithEvents m_a As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_Files As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents m_Open As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents m_ViewDisplay As System.Windows.Forms.ToolStripMenuItem
@@ -42,7 +42,7 @@ Partial Public Class frmMain
     Friend WithEvents m_ScripAutoUpdate As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents m_ClearList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents m_ViewNormal As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents AjutorajoutorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents m_Help As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents NewColumn_ As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents NewColumn2_ As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents cm_EXIFdata As System.Windows.Forms.ContextMenuStrip
