@@ -15,9 +15,6 @@ Partial Public NotInheritable Class MainWindow
     ''' field.
     ''' </summary>
     Friend Shadows Scale As Single = 1
-    Friend Bearing As Double
-    Friend Speed As Double
-    Friend PanX As Double
     Friend MaxLongitude As Double
     Friend OffsetX As Double
     Friend OffsetY As Double
